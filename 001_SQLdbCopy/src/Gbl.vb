@@ -301,7 +301,7 @@ Module Gbl
     ''' </summary>
     Public Property Server(ByVal _rsh As RecordScriptHdr) As String
         Get
-            If _rsh Is Nothing Then Return Server Else Return _rsh.Server
+            If _rsh Is Nothing Then Return Gbl.Server Else Return _rsh.Server
         End Get
         Set(ByVal Value As String)
             If _rsh Is Nothing Then
@@ -347,7 +347,7 @@ Module Gbl
 
     Public Property Database(ByVal _rsh As RecordScriptHdr) As String
         Get
-            If _rsh Is Nothing Then Return Database Else Return _rsh.Database
+            If _rsh Is Nothing Then Return Gbl.Database Else Return _rsh.Database
         End Get
         Set(ByVal Value As String)
             If _rsh Is Nothing Then
@@ -371,7 +371,7 @@ Module Gbl
 
     Public Property Authentication(ByVal _rsh As RecordScriptHdr) As Integer
         Get
-            If _rsh Is Nothing Then Return Authentication Else Return _rsh.Authentication
+            If _rsh Is Nothing Then Return Gbl.Authentication Else Return _rsh.Authentication
         End Get
         Set(ByVal Value As Integer)
             If _rsh Is Nothing Then
@@ -395,7 +395,7 @@ Module Gbl
 
     Public Property Username(ByVal _rsh As RecordScriptHdr) As String
         Get
-            If _rsh Is Nothing Then Return Username Else Return _rsh.UserName
+            If _rsh Is Nothing Then Return Gbl.Username Else Return _rsh.UserName
         End Get
         Set(ByVal Value As String)
             If _rsh Is Nothing Then
@@ -419,7 +419,7 @@ Module Gbl
 
     Public Property Password(ByVal _rsh As RecordScriptHdr) As String
         Get
-            If _rsh Is Nothing Then Return Password Else Return _rsh.Password
+            If _rsh Is Nothing Then Return Gbl.Password Else Return _rsh.Password
         End Get
         Set(ByVal Value As String)
             If _rsh Is Nothing Then
@@ -443,7 +443,7 @@ Module Gbl
 
     Public Property BackupType(ByVal _rsh As RecordScriptHdr) As Integer
         Get
-            If _rsh Is Nothing Then Return BackupType Else Return _rsh.BackupType
+            If _rsh Is Nothing Then Return Gbl.BackupType Else Return _rsh.BackupType
         End Get
         Set(ByVal Value As Integer)
             If _rsh Is Nothing Then
@@ -467,7 +467,7 @@ Module Gbl
 
     Public Property BackupFolder(ByVal _rsh As RecordScriptHdr) As String
         Get
-            If _rsh Is Nothing Then Return BackupFolder Else Return _rsh.BackupFolder
+            If _rsh Is Nothing Then Return Gbl.BackupFolder Else Return _rsh.BackupFolder
         End Get
         Set(ByVal Value As String)
             If _rsh Is Nothing Then
@@ -502,7 +502,7 @@ Module Gbl
 
     Public Property IncludeDateTime(ByVal _rsh As RecordScriptHdr) As Boolean
         Get
-            If _rsh Is Nothing Then Return IncludeDateTime Else Return _rsh.IncludeDateTime
+            If _rsh Is Nothing Then Return Gbl.IncludeDateTime Else Return _rsh.IncludeDateTime
         End Get
         Set(ByVal Value As Boolean)
             If _rsh Is Nothing Then
@@ -526,7 +526,7 @@ Module Gbl
 
     Public Property IncludeServerName(ByVal _rsh As RecordScriptHdr) As Boolean
         Get
-            If _rsh Is Nothing Then Return IncludeServerName Else Return _rsh.IncludeServerName
+            If _rsh Is Nothing Then Return Gbl.IncludeServerName Else Return _rsh.IncludeServerName
         End Get
         Set(ByVal Value As Boolean)
             If _rsh Is Nothing Then
@@ -550,7 +550,7 @@ Module Gbl
 
     Public Property FFCreateSubFolder(ByVal _rsh As RecordScriptHdr) As Boolean
         Get
-            If _rsh Is Nothing Then Return FFCreateSubFolder Else Return _rsh.FFCreateSubFolder
+            If _rsh Is Nothing Then Return Gbl.FFCreateSubFolder Else Return _rsh.FFCreateSubFolder
         End Get
         Set(ByVal Value As Boolean)
             If _rsh Is Nothing Then
@@ -574,7 +574,7 @@ Module Gbl
 
     Public Property FFOutputIndividual(ByVal _rsh As RecordScriptHdr) As Boolean
         Get
-            If _rsh Is Nothing Then Return FFOutputIndividual Else Return _rsh.FFOutputIndividual
+            If _rsh Is Nothing Then Return Gbl.FFOutputIndividual Else Return _rsh.FFOutputIndividual
         End Get
         Set(ByVal Value As Boolean)
             If _rsh Is Nothing Then
@@ -598,7 +598,7 @@ Module Gbl
 
     Public Property FFWriteHeaders(ByVal _rsh As RecordScriptHdr) As Boolean
         Get
-            If _rsh Is Nothing Then Return FFWriteHeaders Else Return _rsh.FFWriteHeaders
+            If _rsh Is Nothing Then Return Gbl.FFWriteHeaders Else Return _rsh.FFWriteHeaders
         End Get
         Set(ByVal Value As Boolean)
             If _rsh Is Nothing Then
@@ -622,7 +622,7 @@ Module Gbl
 
     Public Property FFColumnDetail(ByVal _rsh As RecordScriptHdr) As Boolean
         Get
-            If _rsh Is Nothing Then Return FFColumnDetail Else Return _rsh.FFColumnDetail
+            If _rsh Is Nothing Then Return Gbl.FFColumnDetail Else Return _rsh.FFColumnDetail
         End Get
         Set(ByVal Value As Boolean)
             If _rsh Is Nothing Then
@@ -646,7 +646,7 @@ Module Gbl
 
     Public Property FFDelimited(ByVal _rsh As RecordScriptHdr) As Boolean
         Get
-            If _rsh Is Nothing Then Return FFDelimited Else Return _rsh.FFDelimited
+            If _rsh Is Nothing Then Return Gbl.FFDelimited Else Return _rsh.FFDelimited
         End Get
         Set(ByVal Value As Boolean)
             If _rsh Is Nothing Then
@@ -670,7 +670,7 @@ Module Gbl
 
     Public Property FFDelimiter(ByVal _rsh As RecordScriptHdr) As String
         Get
-            If _rsh Is Nothing Then Return FFDelimiter Else Return _rsh.FFDelimiter
+            If _rsh Is Nothing Then Return Gbl.FFDelimiter Else Return _rsh.FFDelimiter
         End Get
         Set(ByVal Value As String)
             If _rsh Is Nothing Then
@@ -694,7 +694,7 @@ Module Gbl
 
     Public Property FFQualifier(ByVal _rsh As RecordScriptHdr) As String
         Get
-            If _rsh Is Nothing Then Return FFQualifier Else Return _rsh.FFQualifier
+            If _rsh Is Nothing Then Return Gbl.FFQualifier Else Return _rsh.FFQualifier
         End Get
         Set(ByVal Value As String)
             If _rsh Is Nothing Then
@@ -723,7 +723,7 @@ Module Gbl
 
     Public Property FFCSVExtension(ByVal _rsh As RecordScriptHdr) As String
         Get
-            If _rsh Is Nothing Then Return FFCSVExtension Else Return _rsh.FFCSVExtension
+            If _rsh Is Nothing Then Return Gbl.FFCSVExtension Else Return _rsh.FFCSVExtension
         End Get
         Set(ByVal Value As String)
             If _rsh Is Nothing Then
@@ -747,7 +747,7 @@ Module Gbl
 
     Public Property FFSQLInsertExtension(ByVal _rsh As RecordScriptHdr) As String
         Get
-            If _rsh Is Nothing Then Return FFSQLInsertExtension Else Return _rsh.FFSQLInsertExtension
+            If _rsh Is Nothing Then Return Gbl.FFSQLInsertExtension Else Return _rsh.FFSQLInsertExtension
         End Get
         Set(ByVal Value As String)
             If _rsh Is Nothing Then
@@ -771,7 +771,7 @@ Module Gbl
 
     Public Property FFSQLInsertTruncate(ByVal _rsh As RecordScriptHdr) As Boolean
         Get
-            If _rsh Is Nothing Then Return FFSQLInsertTruncate Else Return _rsh.FFSQLInsertTruncate
+            If _rsh Is Nothing Then Return Gbl.FFSQLInsertTruncate Else Return _rsh.FFSQLInsertTruncate
         End Get
         Set(ByVal Value As Boolean)
             If _rsh Is Nothing Then
@@ -795,7 +795,7 @@ Module Gbl
 
     Public Property FFSQLInsertSetIdentityInsert(ByVal _rsh As RecordScriptHdr) As Boolean
         Get
-            If _rsh Is Nothing Then Return FFSQLInsertSetIdentityInsert Else Return _rsh.FFSQLInsertSetIdentityInsert
+            If _rsh Is Nothing Then Return Gbl.FFSQLInsertSetIdentityInsert Else Return _rsh.FFSQLInsertSetIdentityInsert
         End Get
         Set(ByVal Value As Boolean)
             If _rsh Is Nothing Then
@@ -819,7 +819,7 @@ Module Gbl
 
     Public Property FFSQLInsertUse(ByVal _rsh As RecordScriptHdr) As Boolean
         Get
-            If _rsh Is Nothing Then Return FFSQLInsertUse Else Return _rsh.FFSQLInsertUse
+            If _rsh Is Nothing Then Return Gbl.FFSQLInsertUse Else Return _rsh.FFSQLInsertUse
         End Get
         Set(ByVal Value As Boolean)
             If _rsh Is Nothing Then
@@ -843,7 +843,7 @@ Module Gbl
 
     Public Property FFOverrideFolder(ByVal _rsh As RecordScriptHdr) As String
         Get
-            If _rsh Is Nothing Then Return FFOverrideFolder Else Return _rsh.FFOverrideFolder
+            If _rsh Is Nothing Then Return Gbl.FFOverrideFolder Else Return _rsh.FFOverrideFolder
         End Get
         Set(ByVal Value As String)
             If _rsh Is Nothing Then
@@ -867,7 +867,7 @@ Module Gbl
 
     Public Property AccessSP(ByVal _rsh As RecordScriptHdr) As Boolean
         Get
-            If _rsh Is Nothing Then Return AccessSP Else Return _rsh.AccessSP
+            If _rsh Is Nothing Then Return Gbl.AccessSP Else Return _rsh.AccessSP
         End Get
         Set(ByVal Value As Boolean)
             If _rsh Is Nothing Then
@@ -891,7 +891,7 @@ Module Gbl
 
     Public Property AccessSPClean(ByVal _rsh As RecordScriptHdr) As Boolean
         Get
-            If _rsh Is Nothing Then Return AccessSPClean Else Return _rsh.AccessSPClean
+            If _rsh Is Nothing Then Return Gbl.AccessSPClean Else Return _rsh.AccessSPClean
         End Get
         Set(ByVal Value As Boolean)
             If _rsh Is Nothing Then
@@ -915,7 +915,7 @@ Module Gbl
 
     Public Property AccessPK(ByVal _rsh As RecordScriptHdr) As Boolean
         Get
-            If _rsh Is Nothing Then Return AccessPK Else Return _rsh.AccessPK
+            If _rsh Is Nothing Then Return Gbl.AccessPK Else Return _rsh.AccessPK
         End Get
         Set(ByVal Value As Boolean)
             If _rsh Is Nothing Then
