@@ -21,13 +21,14 @@ Public Class CommandLineTests
 
     <Fact>
     Public Sub CsvBackupOfAllTablesFromTheCommandLine()
-        Assert.Equal(0, RunProgram("-srv=" & m_Sql.ServerName, "-db=Sales", "-t=csv", "-a", "-q", "-s"))
+        Assert.Equal(0, RunProgram("-srv=" & m_Sql.ServerName, "-db=Sales", "-t=csv", "-a", "-q", "-s", "-l"))
 
         Assert.Equal({"""CustomerID"",""Name"",""Notes"",""Balance"",""Joined"",""Active""",
                       "1,""Ann O'Neil"",""Says ""hi"""",12.50,2024-01-15 10:30:00,1",
                       "2,""Bob"",,-3.00,2024-03-01,0",
                       "3,""Cy"",""Longest note here"",0.00,,1"}, Lines("Sales/dbo_Customers.txt"))
         Assert.Equal({"""OrderID"",""Line"",""Product"",""Qty""", "10,1,""Widget"",5", "10,2,""Gadget"",1"}, Lines("Sales/dbo_Orders.txt"))
+        Assert.Contains("Table dbo_Customers: a value contains the Text Qualifier "".", File.ReadAllText(Directory.GetFiles(m_Folder, "Sales_*.log").Single))
     End Sub
 
     <Fact>
