@@ -80,7 +80,7 @@ Public Module TestEnv
             Dim sw As Stopwatch = Stopwatch.StartNew()
             While Not p.WaitForExit(700)
                 If sw.Elapsed.TotalSeconds > 120 Then p.Kill() : Throw New TimeoutException("SQLdbCopy did not finish")
-                Using x As Process = Process.Start(New ProcessStartInfo("xdotool", "search --name ^SQLdbCopy$ windowfocus key Return") With {
+                Using x As Process = Process.Start(New ProcessStartInfo("xdotool", "search --onlyvisible --pid " & p.Id & " --name ^SQLdbCopy$ windowfocus key Return") With {
                                                    .UseShellExecute = False, .RedirectStandardError = True, .RedirectStandardOutput = True})
                     x.WaitForExit()
                 End Using
@@ -100,7 +100,7 @@ Public Module TestEnv
 End Module
 
 ''' <summary>
-''' The SQL Server stand-in, started once for the tests on a free port with its own data folder,
+''' The SQL Server stand-in, started once for all the tests on a free port with its own data folder,
 ''' holding the databases Sales, Many (six small tables) and Big (3000 rows).
 ''' </summary>
 Public Class SqlServerFixture
@@ -160,6 +160,7 @@ Public Class SqlServerFixture
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
+        SqlConnection.ClearAllPools()
         If Not m_Server.HasExited Then m_Server.Kill()
     End Sub
 End Class
