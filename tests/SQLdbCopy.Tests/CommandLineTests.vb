@@ -82,11 +82,13 @@ Public Class CommandLineTests
 
     <Fact>
     Public Sub ExpiredProgramStopsAfterFiveTables()
-        SetRegistry("Database", "Many")
+        SetRegistry("Database", "Many", "IncludeDateTime", True)
         Assert.Equal(0, RunProgram("-db=Many", "-t=csv", "-a", "-q", "-s", "-l"))
 
-        Assert.Equal(5, Directory.GetFiles(Path.Combine(m_Folder, "Many")).Length)
-        Assert.False(File.Exists(Path.Combine(m_Folder, "Many", "dbo_T6.txt")))
+        Dim folder As String = Directory.GetDirectories(m_Folder, "Many_*").Single
+        Assert.Matches("Many_\d{8}_\d{6}$", folder)
+        Assert.Equal(5, Directory.GetFiles(folder).Length)
+        Assert.False(File.Exists(Path.Combine(folder, "dbo_T6.txt")))
         Assert.Contains("only 5 Tables are Backed Up", File.ReadAllText(Directory.GetFiles(m_Folder, "Many_*.log").Single))
     End Sub
 
