@@ -136,6 +136,18 @@ Public Class MainFormTests
     End Sub
 
     <Fact>
+    Public Sub WrongPasswordShowsTheServersLoginFailedMessage()
+        SetRegistry("Password", Utilities.EncryptText("wrong"))
+        Ui.Run(Sub()
+                   Dim f As Main = OpenMain()
+                   Invoke(f.llRefreshTableList, "OnLinkClicked", New LinkLabelLinkClickedEventArgs(f.llRefreshTableList.Links(0)))
+                   Assert.StartsWith("Error: Login failed for user '" & SqlServerFixture.User & "'.", Ui.Messages(1))
+                   Assert.Equal(Global.SQLdbCopy.My.Resources.Resources.MsgNoDBConnection, Ui.Messages(2))
+                   Assert.Equal(0, f.lvTables.Items.Count)
+               End Sub)
+    End Sub
+
+    <Fact>
     Public Sub CancelStopsARunningBackup()
         SetRegistry("Database", "Big", "DisplayTablesOnLoad", True)
         Ui.Run(Sub()

@@ -120,8 +120,16 @@ Public Class ScriptTests
                    Assert.Equal({"1"}, f.lvScript.Items.Cast(Of ListViewItem).Select(Function(i) i.Text))
 
                    f.lvScript.Items(0).Selected = True
+                   f.EditCommandToolStripMenuItem.PerformClick()
+                   Assert.Equal({"dbo_Customers", "Balance", ">=", "10", "Update"}, {f.cbTables.Text, f.cbColumns.Text, f.cbConditions.Text, f.txtFilter.Text, f.btnAddCommand.Text})
+                   SelectIn(f.cbConditions, "BETWEEN")
+                   f.txtBetween1.Text = "10" : f.txtBetween2.Text = "20"
+                   f.btnAddCommand.PerformClick()
+                   Assert.Equal("10 AND 20", f.lvScript.Items(0).SubItems(4).Text)
+
+                   f.lvScript.Items(0).Selected = True
                    f.ShowGeneratedCommandToolStripMenuItem.PerformClick()
-                   Assert.Equal("SELECT * FROM [dbo].[Customers] WHERE [Balance] >= 10;", Ui.Messages.Last)
+                   Assert.Equal("SELECT * FROM [dbo].[Customers] WHERE [Balance] BETWEEN 10 AND 20;", Ui.Messages.Last)
 
                    Ui.Handle(Function(d)
                                  Dim name As ComboBox = d.Controls.OfType(Of ComboBox).Where(Function(c) c.GetType Is GetType(ComboBox)).Last
@@ -139,7 +147,7 @@ Public Class ScriptTests
         Dim saved As New DBBUScript(file)
         Assert.Equal("Made in the editor", saved.HdrRecord.Description)
         Dim cmd As New RecordScriptCmd(saved.GetCmds(0))
-        Assert.Equal({"1", "dbo_Customers", "Balance", ">=", "10"}, {cmd.Sequence.ToString, cmd.Table, cmd.Column, cmd.Condition, cmd.Filter})
+        Assert.Equal({"1", "dbo_Customers", "Balance", "BETWEEN", "10 AND 20"}, {cmd.Sequence.ToString, cmd.Table, cmd.Column, cmd.Condition, cmd.Filter})
     End Sub
 
     <Fact>
