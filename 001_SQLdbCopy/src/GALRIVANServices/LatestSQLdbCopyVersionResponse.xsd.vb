@@ -7,7 +7,7 @@ Namespace GALRIVANServices
     <System.CodeDom.Compiler.GeneratedCodeAttribute("System.ServiceModel", "4.0.0.0"),  _
      System.Diagnostics.DebuggerStepThroughAttribute(),  _
      System.ComponentModel.EditorBrowsableAttribute(System.ComponentModel.EditorBrowsableState.Advanced),  _
-     System.Runtime.Serialization.DataContractAttribute()>  _
+     System.Runtime.Serialization.DataContractAttribute(Namespace:="http://www.softwareupdates.example/")>  _
     Public Class LatestSQLdbCopyVersionRequestBody
         
         Public Sub New()
