@@ -23,7 +23,7 @@ Public Class SqlDatabase
     Private Shared ReadOnly MaxLength As New Regex("('(?:[^']|'')*')|\(\s*max\s*\)", RegexOptions.IgnoreCase)
 
     ''' <summary>SQL Server's system types, by name: system type id.</summary>
-    Private Shared ReadOnly SystemTypes As New Dictionary(Of String, Integer) From {
+    Friend Shared ReadOnly SystemTypes As New Dictionary(Of String, Integer) From {
         {"image", 34}, {"text", 35}, {"uniqueidentifier", 36}, {"date", 40}, {"tinyint", 48}, {"smallint", 52},
         {"int", 56}, {"real", 59}, {"money", 60}, {"datetime", 61}, {"float", 62}, {"ntext", 99}, {"bit", 104},
         {"decimal", 106}, {"numeric", 108}, {"smallmoney", 122}, {"bigint", 127}, {"varbinary", 165},
@@ -70,21 +70,24 @@ Public Class SqlDatabase
         Return names
     End Function
 
+    ''' <summary>A command with its parameters given as name, value, name, value ...</summary>
+    Private Function NewCommand(ByVal sql As String, ByVal nameValues() As Object) As SqliteCommand
+        Dim cmd As New SqliteCommand(sql, m_Conn)
+        For i As Integer = 0 To nameValues.Length - 1 Step 2
+            cmd.Parameters.AddWithValue(CStr(nameValues(i)), nameValues(i + 1))
+        Next
+        Return cmd
+    End Function
+
     Private Sub Execute(ByVal sql As String, ParamArray nameValues() As Object)
-        Using cmd As New SqliteCommand(sql, m_Conn)
-            For i As Integer = 0 To nameValues.Length - 1 Step 2
-                cmd.Parameters.AddWithValue(CStr(nameValues(i)), nameValues(i + 1))
-            Next
+        Using cmd As SqliteCommand = NewCommand(sql, nameValues)
             cmd.ExecuteNonQuery()
         End Using
     End Sub
 
     Private Function Query(ByVal sql As String, ParamArray nameValues() As Object) As List(Of Object())
         Dim rows As New List(Of Object())
-        Using cmd As New SqliteCommand(sql, m_Conn)
-            For i As Integer = 0 To nameValues.Length - 1 Step 2
-                cmd.Parameters.AddWithValue(CStr(nameValues(i)), nameValues(i + 1))
-            Next
+        Using cmd As SqliteCommand = NewCommand(sql, nameValues)
             Using r As SqliteDataReader = cmd.ExecuteReader()
                 While r.Read()
                     Dim row(r.FieldCount - 1) As Object

@@ -20,14 +20,6 @@ Public Class TdsColumn
     Public Scale As Integer
 
     ''' <summary>
-    ''' The SQL Server types that results carry as they are; any other declared type goes as
-    ''' nvarchar.
-    ''' </summary>
-    Public Shared ReadOnly KnownTypes() As String = {"int", "bigint", "smallint", "tinyint", "bit", "decimal", "numeric", _
-        "money", "smallmoney", "float", "real", "datetime", "date", "char", "varchar", "nchar", "nvarchar", "text", "ntext", _
-        "xml", "binary", "varbinary", "image", "uniqueidentifier"}
-
-    ''' <summary>
     ''' Parses a declared type such as "nvarchar(50)", "decimal(18,2)" or "int IDENTITY(1,1)".
     ''' </summary>
     Public Shared Sub ParseType(ByVal declared As String, ByRef typeName As String, ByRef length As Integer, ByRef precision As Integer, ByRef scale As Integer)
@@ -62,7 +54,8 @@ Public Class TdsColumn
             Case "", "integer", "blob", "null"
                 Return Nothing
         End Select
-        If Array.IndexOf(KnownTypes, c.TypeName) < 0 Then
+        ' Any declared type that is not one of SQL Server's system types goes as nvarchar.
+        If Not SqlDatabase.SystemTypes.ContainsKey(c.TypeName) Then
             c.TypeName = "nvarchar" : c.Length = -1
         End If
         Return c
