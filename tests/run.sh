@@ -18,7 +18,7 @@ while kill -0 $pid 2>/dev/null; do
   sleep 2
   if grep -q '^  Finished:' "$log"; then
     waited=$((waited + 2))
-    if [ $waited -ge 60 ]; then pkill -P $pid; pkill -f "xunit.console.exe" ; break; fi
+    if [ $waited -ge 60 ]; then pkill -KILL -P $pid -f xunit.console.exe; break; fi
   fi
 done
 wait $pid 2>/dev/null

@@ -80,7 +80,7 @@ Public Module TestEnv
             Dim sw As Stopwatch = Stopwatch.StartNew()
             While Not p.WaitForExit(700)
                 If sw.Elapsed.TotalSeconds > 120 Then p.Kill() : Throw New TimeoutException("SQLdbCopy did not finish")
-                Using x As Process = Process.Start(New ProcessStartInfo("xdotool", "search --onlyvisible --pid " & p.Id & " --name ^SQLdbCopy$ windowfocus key Return") With {
+                Using x As Process = Process.Start(New ProcessStartInfo("xdotool", "search --onlyvisible --name ^SQLdbCopy$ key --window %1 Return") With {
                                                    .UseShellExecute = False, .RedirectStandardError = True, .RedirectStandardOutput = True})
                     x.WaitForExit()
                 End Using
