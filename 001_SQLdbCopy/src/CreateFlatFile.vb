@@ -293,11 +293,6 @@ Public Class CreateFlatFile
                     ' return the columns in the same order and no more of them.
                     For iColumnCntr As Integer = 0 To pbReader.FieldCount - 1
                         bForceText = IsColumnText(sti.scis(iColumnCntr))
-                        ' A BETWEEN condition turns off quoting for every column, text ones
-                        ' included.
-                        If UseScriptFile AndAlso _rsc.Condition = "BETWEEN" Then
-                            bForceText = False
-                        End If
                         If bForceText = False Then
                             ' Dates must be quoted in insert statements even though flat files
                             ' leave them bare.

@@ -299,7 +299,7 @@ Public Class Main
     End Sub
 
     Private Sub lvTables_Create()
-        NorriRix.General.ListView_Create(lvTables, m_lvTablesColumnNames, m_lvTablesColumnTypes, m_lvTablesColumnWidth, m_lvTablesColumnAlign, 0, SortOrder.Ascending)
+        NorriRix.General.ListView_Create(lvTables, m_lvTablesColumnNames, m_lvTablesColumnTypes, m_lvTablesColumnWidth, m_lvTablesColumnAlign, 0, Windows.Forms.SortOrder.Ascending)
         lvTables.CheckBoxes = True
     End Sub
 

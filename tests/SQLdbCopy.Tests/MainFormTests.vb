@@ -109,7 +109,6 @@ Public Class MainFormTests
                    Assert.Equal({"dbo_Customers", "dbo_Orders"}, f.lvTables.Items.Cast(Of ListViewItem).Select(Function(i) i.Text))
 
                    ClickColumn(f.lvTables, 0)
-                   ClickColumn(f.lvTables, 0)
                    Assert.Equal({"dbo_Orders", "dbo_Customers"}, f.lvTables.Items.Cast(Of ListViewItem).Select(Function(i) i.Text))
                    Assert.Equal("      Table Name " & ChrW(&H25BC), f.lvTables.Columns(0).Text)
                    ClickColumn(f.lvTables, 1)
@@ -132,6 +131,9 @@ Public Class MainFormTests
                    Assert.Equal({"dbo_Customers", "6", "3", "3", ""}, customers.SubItems.Cast(Of ListViewItem.ListViewSubItem).Select(Function(s) s.Text))
                    Assert.Contains("Created 2 Flat Files In " & m_Folder & "Sales" & Path.DirectorySeparatorChar, Ui.Messages)
                    Assert.True(File.Exists(Path.Combine(m_Folder, "Sales", "dbo_Orders.sql")))
+                   ClickColumn(f.lvTables, 2)
+                   Assert.Equal({"dbo_Orders", "dbo_Customers"}, f.lvTables.Items.Cast(Of ListViewItem).Select(Function(i) i.Text))
+                   Assert.Equal("Rows " & ChrW(&H25B2), f.lvTables.Columns(2).Text)
                End Sub)
     End Sub
 

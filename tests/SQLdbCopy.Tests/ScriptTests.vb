@@ -58,7 +58,7 @@ Public Class ScriptTests
         Assert.Equal({"(1,", "(3,"}, customers.Where(Function(l) l.StartsWith("INSERT")).Select(Function(l) l.Substring(l.IndexOf("VALUES ") + 7, 3)))
         Assert.DoesNotContain("USE [Sales];", customers)
         Dim orders As String() = File.ReadAllLines(Path.Combine(m_Folder, "Sales", "dbo_Orders.sql"))
-        Assert.Single(orders, Function(l) l.StartsWith("INSERT") AndAlso l.EndsWith("VALUES (10,1,Widget,5);"))
+        Assert.Single(orders, Function(l) l.StartsWith("INSERT") AndAlso l.EndsWith("VALUES (10,1,'Widget',5);"))
         Dim log As String = File.ReadAllText(Directory.GetFiles(m_Folder, "Sales_*.log").Single)
         Assert.Contains("Error: dbo_Missing", log)
     End Sub
