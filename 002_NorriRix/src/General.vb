@@ -5,11 +5,11 @@ Public Class General
     Public Shared Function CheckForDBNullDateFull(ByVal _object As Object) As String
         ' Only a real Date value is formatted, and a date held as a string returns empty. The
         ' output uses the current culture's general format.
-        If IsDBNull(_object) OrElse _object.GetType IsNot GetType(Date) Then Return String.Empty
+        If IsDBNull(_object) OrElse TypeOf _object IsNot Date Then Return String.Empty
         Return CType(_object, Date).ToString
     End Function
     Public Shared Function CheckForDBNullDateShort(ByVal _object As Object) As String
-        If IsDBNull(_object) OrElse _object.GetType IsNot GetType(Date) Then Return String.Empty
+        If IsDBNull(_object) OrElse TypeOf _object IsNot Date Then Return String.Empty
         ' The slashes are replaced by the current culture's date separator, so the output is not
         ' always slash-separated.
         Return String.Format("{0:MM/dd/yyyy}", _object)

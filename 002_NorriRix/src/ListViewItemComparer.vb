@@ -38,6 +38,8 @@ Public Class ListViewItemComparer
         End Get
         Set(ByVal Value() As Char)
             m_cColumnTypes = Value
+            ' Columns past the end of the new array compare as text.
+            m_nMaxColumn = If(Value Is Nothing, -1, Value.GetUpperBound(0))
         End Set
     End Property
 
@@ -222,21 +224,27 @@ Public Class ListViewItemComparer
                     Exit Select
 
                 Case ColumnTypeTimeSpan
-                    ' TimeSpan and Version text must parse; a failure is caught below and counts
-                    ' as equal.
-                    _result = TimeSpan.Compare(TimeSpan.Parse(sX), TimeSpan.Parse(sY))
+                    ' Blank or unparseable TimeSpan and Version values sort first when ascending,
+                    ' as in the other typed columns.
+                    Dim tsX, tsY As TimeSpan
+                    If Not TimeSpan.TryParse(sX, tsX) Then tsX = TimeSpan.MinValue
+                    If Not TimeSpan.TryParse(sY, tsY) Then tsY = TimeSpan.MinValue
+                    _result = TimeSpan.Compare(tsX, tsY)
                     Exit Select
 
                 Case ColumnTypeVersion
-                    Dim version1 As Version = New Version(sX)
-                    Dim version2 As Version = New Version(sY)
-                    _result = version1.CompareTo(version2)
+                    Dim version1 As Version = Nothing
+                    Dim version2 As Version = Nothing
+                    ' A version that does not parse stays Nothing, which sorts before any version.
+                    Version.TryParse(sX, version1)
+                    Version.TryParse(sY, version2)
+                    _result = If(version1 Is Nothing, If(version2 Is Nothing, 0, -1), version1.CompareTo(version2))
                     Exit Select
 
                 Case ColumnTypeIntegerTag
-                    ' Tags must hold Integers. A difference outside the Integer range throws and
-                    ' is caught, counting as equal.
-                    _result = CType(oX, Integer) - CType(oY, Integer)
+                    ' Tags must hold Integers. They are compared rather than subtracted, since the
+                    ' difference can overflow.
+                    _result = CType(oX, Integer).CompareTo(CType(oY, Integer))
                     Exit Select
 
                 Case ColumnTypeLongTag

@@ -587,6 +587,7 @@ Public Class MruMenu
         If Me.m_NumEntries > 0 Then
             Me.m_MRUMenuItem.DropDownItems.Clear()
             Me.m_NumEntries = 0
+            Me.ResequenceMenuItems()
         End If
     End Sub
 

@@ -39,7 +39,7 @@ Public Class RegArray
           m_nMaxItems = c_MinItems
         End If
         While m_RegItems.Count > m_nMaxItems
-          m_RegItems.RemoveAt(m_nMaxItems)
+          m_RegItems.RemoveAt(0)
         End While
       End If
     End Set
@@ -121,8 +121,9 @@ Public Class RegArray
         End If
       End If
       ' After this loop the count is below the cap, so the append leaves at most MaxItems entries.
+      ' The oldest entries, at the start, go first.
       While m_RegItems.Count >= m_nMaxItems
-        RemoveItem(m_RegItems.Count - 1)
+        RemoveItem(0)
       End While
       Dim RegItem As New RegItem(_Text)
       m_RegItems.Add(RegItem)

@@ -64,20 +64,27 @@ Public Class NorriRixTests
         For Each v As String In {"x", "y", "X", "z", "w"}
             list.AddItem(v)
         Next
-        Assert.Equal("y,X,w", list.Join(","c))
+        Assert.Equal("X,z,w", list.Join(","c))
         list.MaxItems = 40
         Assert.Equal(15, list.MaxItems)
         list.MaxItems = 1
         Assert.Equal(5, list.MaxItems)
         list.SaveToRegistry()
         list.RemoveItem("x")
-        Assert.Equal("y,w", list.Join(","c))
+        Assert.Equal("z,w", list.Join(","c))
 
         Dim reloaded As New RegArray(Key & "\Arr", True)
-        Assert.Equal("y,X,w", reloaded.Join(","c))
+        Assert.Equal("X,z,w", reloaded.Join(","c))
         reloaded.Sort()
         Assert.Equal("w", reloaded(0).Text)
         Assert.Throws(Of ArgumentException)(Sub() reloaded.AddItem(""))
+
+        Dim lowered As New RegArray
+        For Each v As String In {"a", "b", "c", "d", "e", "f", "g"}
+            lowered.AddItem(v)
+        Next
+        lowered.MaxItems = 5
+        Assert.Equal("c,d,e,f,g", lowered.Join(","c))
     End Sub
 
     <Fact>
@@ -121,6 +128,7 @@ Public Class NorriRixTests
         Assert.Equal(0, New ListViewItemComparer(0, {"9"c}).Compare(x, y))
         Assert.Equal(0, New ListViewItemComparer(4, types).Compare(x, y))
         Assert.Equal(0, New ListViewItemComparer(2, types, SortOrder.None).Compare(x, y))
+        Assert.True(New ListViewItemComparer(1) With {.ColumnTypes = types}.Compare(x, y) > 0)
     End Sub
 
     <Fact>
