@@ -435,6 +435,8 @@ Public Class CreateAccessDB
     End Sub
     Public Sub CloseAccessDatabase()
         Try
+            ' The database is not open yet when the backup stops while the tables are created.
+            If m_connDB Is Nothing Then Exit Sub
             If m_connDB.State = ConnectionState.Open Then
                 m_connDB.Close()
             End If

@@ -139,8 +139,11 @@ Public Class CreateFlatFile
                         iFFWidth = ffo.MaxLength
                     End If
                 Next
-                ' Precision raises the width even when an override set it.
+                ' Precision raises the width even when an override set it. A sign takes one more
+                ' place, and a scale a decimal point, with a zero before it when all digits follow it.
                 If (iFFPrec > 0) Then
+                    If sti.scis(iCntr).ColumnScale > 0 Then iFFPrec += If(sti.scis(iCntr).ColumnScale < iFFPrec, 1, 2)
+                    iFFPrec += 1
                     If iFFPrec > iFFWidth Then
                         iFFWidth = iFFPrec
                     End If

@@ -40,6 +40,7 @@ Public Class DBBUScript
     Private Const c_Ascending As String = " ASC"
     Private Const c_AscendingComma As String = " ASC,"
     Private Const c_SingleQuote As String = "'"
+    Private Const c_DateLiteral As String = "yyyyMMdd"
     Private ReadOnly m_sConditions() As String = {"=", "<>", "<", "<=", ">", ">=", "LIKE", "IS NULL", "IS NOT NULL", cBetween}
     Public ReadOnly Property Conditions() As String()
         Get
@@ -280,11 +281,11 @@ Public Class DBBUScript
         Dim sTemp As String = _Filter.Trim
         If _sci.DataType.Contains(My.Resources.ConstDate) Then
             If sTemp.ToUpper = cYesterday Then
-                ' TODAY and YESTERDAY resolve when the SQL is built, using the local clock and the
-                ' short date format.
-                sTemp = Date.Now.AddDays(-1).ToShortDateString
+                ' TODAY and YESTERDAY resolve when the SQL is built, using the local clock, as
+                ' yyyyMMdd, which the server reads the same way in every language.
+                sTemp = Date.Now.AddDays(-1).ToString(c_DateLiteral, Globalization.CultureInfo.InvariantCulture)
             ElseIf sTemp.ToUpper = cToday Then
-                sTemp = Date.Now.ToShortDateString
+                sTemp = Date.Now.ToString(c_DateLiteral, Globalization.CultureInfo.InvariantCulture)
             End If
         ElseIf _sci.DataType.Contains(My.Resources.ConstBit) Then
             If Array.IndexOf(m_sBitOn, sTemp.ToUpper) >= 0 Then
@@ -355,7 +356,7 @@ Public Class DBBUScript
             m_ds.ReadXml(m_sFilename)
             ' The header is always the row with key 1.
             HdrRecord = GetHdr(HdrRecordID)
-            IsHdrValid = ValidHeader(m_recHdr)
+            IsHdrValid = m_recHdr IsNot Nothing AndAlso ValidHeader(m_recHdr)
         End If
     End Sub
     Private Sub NewCommon()

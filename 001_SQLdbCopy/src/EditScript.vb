@@ -179,8 +179,11 @@ Public Class EditScript
       'And Get a list of Columns
       Dim sqlcn As Data.SqlClient.SqlConnection = GetSQLConnection(sci, True)
       If sqlcn Is Nothing Then Throw New Exception(My.Resources.MsgNoDBConnection)
-      dbScript.stis = GetSQLTableList(sqlcn)
-      sqlcn.Close()
+      Try
+        dbScript.stis = GetSQLTableList(sqlcn)
+      Finally
+        sqlcn.Close()
+      End Try
 
       Dim n As Integer = 0
       ' The array is sized to the table count. With no tables the upper bound is -1, and ReDim
@@ -433,6 +436,7 @@ Public Class EditScript
         'Update the record and listview item
         rsc = DirectCast(m_lvSelectedCmd.Tag, RecordScriptCmd)
         MoveDataToCmd(rsc)
+        dbScript.ValidCommand(rsc, m_stiEdit, m_sciEdit)
         PopulateListView(rsc, m_lvSelectedCmd)
 
       End If

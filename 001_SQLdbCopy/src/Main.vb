@@ -599,7 +599,8 @@ Public Class Main
         Dim sMessage As String = String.Empty
         Dim nBackupType As Integer = CInt(cbBackupType.SelectedIndex)
 
-        If UseScriptFile Then nBackupType = dbScript.HdrRecord.BackupType
+        ' A script without a header keeps the chosen type; the backup then reports the missing header.
+        If UseScriptFile AndAlso dbScript.HdrRecord IsNot Nothing Then nBackupType = dbScript.HdrRecord.BackupType
 
         Select Case nBackupType
             Case 0
@@ -645,7 +646,7 @@ Public Class Main
     End Sub
 
     Private Sub DoListAvailableTables()
-        Dim sConn As SqlConnection
+        Dim sConn As SqlConnection = Nothing
         Dim sqlData As SQLTableInfo()
         Dim tblInfo As SQLTableInfo
 
@@ -694,6 +695,7 @@ Public Class Main
         Catch excp As Exception
             DisplayMsg(excp.Message)
         Finally
+            If sConn IsNot Nothing Then sConn.Close()
             Me.UseWaitCursor = False
         End Try
     End Sub
@@ -726,6 +728,7 @@ Public Class Main
         Dim cadb As CreateAccessDB = Nothing
         Dim tbl As SQLTableInfo
         Dim scr_hdr As RecordScriptHdr = Nothing
+        Dim sFullFileName As String = String.Empty
 
         Dim tablesToBackup As List(Of TableToBackup) = Nothing
 
@@ -733,30 +736,30 @@ Public Class Main
             scr_hdr = dbScript.HdrRecord
         End If
 
-        ' The folder must already exist; it is not created for Access output.
-        If System.IO.Directory.Exists(BackupFolder(scr_hdr)) = False Then
-            Throw New Exception(My.Resources.MsgOFNT)
-        End If
-
-        ' get tthe connection info
-        connectInfo = GetSQLConnectInfo()
-
-        ' need to figure out to create a filename base on the server name and database name passed to it
-        sDBName = connectInfo.Database
-
-        If IncludeServerName(scr_hdr) Then
-            sDBName = connectInfo.Server & c_FileSeparator & sDBName
-        End If
-        ' Spaces and backslashes are replaced after the whole name is built. For example, server
-        ' "SRV\SQL" and database "My Db" give "SRV_SQL_My_Db.mdb".
-        If IncludeDateTime(scr_hdr) Then sDBName = sDBName & c_FileSeparator & String.Format(My.Resources.FormatDateTimeFilename, Now)
-        sDBName = sDBName & ".mdb"
-        sDBName = sDBName.Replace(" ", "_").Replace("\", "_")
-
-        ' BackupFolder is joined without a separator, so it must end with one.
-        Dim sFullFileName As String = BackupFolder(scr_hdr) & sDBName
-
         Try
+            ' The folder must already exist; it is not created for Access output.
+            If System.IO.Directory.Exists(BackupFolder(scr_hdr)) = False Then
+                Throw New Exception(My.Resources.MsgOFNT)
+            End If
+
+            ' get tthe connection info
+            connectInfo = GetSQLConnectInfo()
+
+            ' need to figure out to create a filename base on the server name and database name passed to it
+            sDBName = connectInfo.Database
+
+            If IncludeServerName(scr_hdr) Then
+                sDBName = connectInfo.Server & c_FileSeparator & sDBName
+            End If
+            ' Spaces and backslashes are replaced after the whole name is built. For example, server
+            ' "SRV\SQL" and database "My Db" give "SRV_SQL_My_Db.mdb".
+            If IncludeDateTime(scr_hdr) Then sDBName = sDBName & c_FileSeparator & String.Format(My.Resources.FormatDateTimeFilename, Now)
+            sDBName = sDBName & ".mdb"
+            sDBName = sDBName.Replace(" ", "_").Replace("\", "_")
+
+            ' BackupFolder is joined without a separator, so it must end with one.
+            sFullFileName = BackupFolder(scr_hdr) & sDBName
+
             m_bCancel = False
             tablesToBackup = New List(Of TableToBackup)
 

@@ -82,9 +82,8 @@ Public Class Options
         If txtFFColumnDelimiter.Text.Trim <> Gbl.FFDelimiter(m_recordScriptHdr) Then
             Gbl.FFDelimiter(m_recordScriptHdr) = txtFFColumnDelimiter.Text.Trim
         End If
-        ' Unlike the delimiter, the qualifier is stored as typed, not trimmed.
-        If txtFFTextQualifier.Text <> Gbl.FFQualifier(m_recordScriptHdr) Then
-            Gbl.FFQualifier(m_recordScriptHdr) = txtFFTextQualifier.Text
+        If txtFFTextQualifier.Text.Trim <> Gbl.FFQualifier(m_recordScriptHdr) Then
+            Gbl.FFQualifier(m_recordScriptHdr) = txtFFTextQualifier.Text.Trim
         End If
         If txtCSVExtension.Text <> Gbl.FFCSVExtension(m_recordScriptHdr) Then
             Gbl.FFCSVExtension(m_recordScriptHdr) = txtCSVExtension.Text

@@ -181,16 +181,17 @@ Public Class SqlDatabase
     End Sub
 
     ''' <summary>
-    ''' A quoted date in a form other than ISO (such as 12/31/2024) becomes ISO text, so that it
-    ''' compares with the stored ISO dates as a date, as in SQL Server.
+    ''' A quoted date in a form other than ISO (such as 12/31/2024 or 20241231) becomes ISO text, so
+    ''' that it compares with the stored ISO dates as a date, as in SQL Server.
     ''' </summary>
     Public Shared Function IsoDateLiterals(ByVal sql As String) As String
         Return QuotedText.Replace(sql, Function(m As Match) As String
                                            Dim s As String = m.Groups(1).Value
                                            Dim d As DateTime
-                                           If ShortDate.IsMatch(s) AndAlso Not IsoDate.IsMatch(s) AndAlso
+                                           If (ShortDate.IsMatch(s) AndAlso Not IsoDate.IsMatch(s) AndAlso
                                               (DateTime.TryParse(s, CultureInfo.CurrentCulture, DateTimeStyles.AllowWhiteSpaces, d) OrElse
-                                               DateTime.TryParse(s, CultureInfo.InvariantCulture, DateTimeStyles.AllowWhiteSpaces, d)) Then
+                                               DateTime.TryParse(s, CultureInfo.InvariantCulture, DateTimeStyles.AllowWhiteSpaces, d))) OrElse
+                                              DateTime.TryParseExact(s, "yyyyMMdd", CultureInfo.InvariantCulture, DateTimeStyles.None, d) Then
                                                Return "'" & d.ToString(If(d.TimeOfDay = TimeSpan.Zero, "yyyy-MM-dd", "yyyy-MM-dd HH:mm:ss"), CultureInfo.InvariantCulture) & "'"
                                            End If
                                            Return m.Value

@@ -58,13 +58,17 @@ Public Class CommandLineTests
         Assert.Equal(0, RunProgram("-db=Sales", "-t=csv", "-a", "-q", "-s"))
 
         Dim text() As String = File.ReadAllLines(Path.Combine(m_Folder, "127.0.0.1," & m_Sql.Port & "_Sales.txt"))
-        ' CustomerID: precision 10; Name: override 4, so its header is cut; Notes: longest value 17;
-        ' Balance: precision 10; Joined: date 19; Active: header 6.
+        ' CustomerID: precision 10 and a sign; Name: override 4, so its header is cut; Notes: longest
+        ' value 17; Balance: precision 10, a sign and a point; Joined: date 19; Active: header 6.
         Assert.Contains("ColumnID: 3  ColumnName: Notes  DataType: nvarchar  MaxLength: -1  ColumnPrec: 0  ColumnScale: 0  FlatFileFieldWidth: 17", text)
-        Assert.Contains("CustomerIDNameNotes            Balance   Joined             Active", text)
-        Assert.Contains("1         Ann Says ""hi""        12.50     2024-01-15 10:30:001     ", text)
-        Assert.Contains("OrderID   Line Product             Qty       ", text)
-        Assert.Contains("10        2    Gadget              1         ", text)
+        Assert.Contains("CustomerID NameNotes            Balance     Joined             Active", text)
+        Assert.Contains("1          Ann Says ""hi""        12.50       2024-01-15 10:30:001     ", text)
+        Assert.Contains("OrderID    Line  Product             Qty        ", text)
+        Assert.Contains("10         2     Gadget              1          ", text)
+
+        ' Negative numbers at full precision keep every digit.
+        Assert.Equal(0, RunProgram("-db=Ledger", "-t=csv", "-a", "-q", "-s"))
+        Assert.Contains("-12345678.90-0.500", File.ReadAllLines(Path.Combine(m_Folder, "127.0.0.1," & m_Sql.Port & "_Ledger.txt")))
     End Sub
 
     <Fact>
@@ -77,7 +81,9 @@ Public Class CommandLineTests
         Assert.Equal({"adInteger", "adVarWChar", "adLongVarWChar", "adNumeric", "adDate", "adBoolean"}, customers.Elements("Column").Select(Function(c) c.@Type))
         Dim orders As XElement = catalog.Root.Elements("Table").Single(Function(t) t.@Name = "dbo_Orders")
         Assert.Equal({"OrderID", "Line"}, orders.Element("Index").Elements("Column").Select(Function(c) c.Value))
-        Assert.Contains("Open Access DB: OleDb is not implemented", File.ReadAllText(Directory.GetFiles(m_Folder, "Sales_*.log").Single))
+        Dim log As String = File.ReadAllText(Directory.GetFiles(m_Folder, "Sales_*.log").Single)
+        Assert.Contains("Open Access DB: OleDb is not implemented", log)
+        Assert.Contains("Created Access Database: Sales.mdb In " & m_Folder & "Sales.mdb", log)
     End Sub
 
     <Fact>

@@ -103,7 +103,7 @@ Public Class MainFormTests
                                             End Sub)
                    f.DBSelectToolStripMenuItem.PerformClick()
 
-                   Assert.Equal({"Big", "Many", "Sales"}, offered)
+                   Assert.Equal({"Big", "Ledger", "Many", "Sales"}, offered)
                    Assert.Equal("Sales", f.txtDatabase.Text)
                    Assert.Equal(0, Field(Of MruMenu)(f, "m_MruDBs").NumEntries)
                    Assert.Equal({"dbo_Customers", "dbo_Orders"}, f.lvTables.Items.Cast(Of ListViewItem).Select(Function(i) i.Text))
@@ -134,6 +134,13 @@ Public Class MainFormTests
                    ClickColumn(f.lvTables, 2)
                    Assert.Equal({"dbo_Orders", "dbo_Customers"}, f.lvTables.Items.Cast(Of ListViewItem).Select(Function(i) i.Text))
                    Assert.Equal("Rows " & ChrW(&H25B2), f.lvTables.Columns(2).Text)
+
+                   ' An Access backup into a folder removed since is reported, and the form is usable again.
+                   Gbl.BackupFolder = m_Folder & "removed" & Path.DirectorySeparatorChar
+                   f.cbBackupType.SelectedIndex = 0
+                   f.btnBackup.PerformClick()
+                   Assert.Contains(Global.SQLdbCopy.My.Resources.Resources.MsgOFNT, Ui.Messages)
+                   Assert.True(f.btnBackup.Enabled And f.msMenu.Enabled)
                End Sub)
     End Sub
 

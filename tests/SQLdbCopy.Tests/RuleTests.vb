@@ -65,10 +65,16 @@ Public Class RuleTests
     <Fact>
     Public Sub DateKeywordsBecomeTodaysDateAndCompareAsDatesOnTheServer()
         Dim rsc As RecordScriptCmd = Command("dbo_T", "Born", "<", "today")
-        Assert.Equal("SELECT * FROM [dbo].[T] WHERE [Born] < '" & Date.Now.ToShortDateString & "';",
-                     m_Script.FormatSQLSelect(rsc, m_Table, m_Table.scis(2)))
+        Dim today As String = Date.Now.ToString("yyyyMMdd", Globalization.CultureInfo.InvariantCulture)
+        Dim culture As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("en-GB")
+        Try
+            Assert.Equal("SELECT * FROM [dbo].[T] WHERE [Born] < '" & today & "';", m_Script.FormatSQLSelect(rsc, m_Table, m_Table.scis(2)))
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = culture
+        End Try
         Using conn As SqlConnection = GetSQLConnection("Sales")
-            Dim select9 As String = Global.SQLdbCopy.My.Resources.Resources.SQLSelectAllWhere & "< '" & Date.Now.ToShortDateString & "';"
+            Dim select9 As String = Global.SQLdbCopy.My.Resources.Resources.SQLSelectAllWhere & "< '" & today & "';"
             Using cmd As New SqlCommand(String.Format(select9, "dbo", "Customers", "Joined"), conn), r As SqlDataReader = cmd.ExecuteReader
                 Dim ids As New List(Of Integer)
                 While r.Read : ids.Add(r.GetInt32(0)) : End While

@@ -61,6 +61,16 @@ Public Class ScriptTests
         Assert.Single(orders, Function(l) l.StartsWith("INSERT") AndAlso l.EndsWith("VALUES (10,1,'Widget',5);"))
         Dim log As String = File.ReadAllText(Directory.GetFiles(m_Folder, "Sales_*.log").Single)
         Assert.Contains("Error: dbo_Missing", log)
+
+        ' A script saved without its header row is reported, not run.
+        Dim noHeader As New DBBUScript
+        Dim rsc As RecordScriptCmd = noHeader.GetBlankCmdRecord
+        rsc.Sequence = 1 : rsc.Table = "dbo_Orders" : rsc.Column = "*" : rsc.Condition = "" : rsc.Filter = ""
+        noHeader.AddCmdRecord(rsc)
+        noHeader.Save(script)
+        File.Delete(Directory.GetFiles(m_Folder, "Sales_*.log").Single)
+        Assert.Equal(0, RunProgram("-scr=" & script, "-q", "-s", "-l"))
+        Assert.Contains(Global.SQLdbCopy.My.Resources.Resources.MsgHdrNotFound, File.ReadAllText(Directory.GetFiles(m_Folder, "*.log").Single))
     End Sub
 
     <Fact>
@@ -76,6 +86,11 @@ Public Class ScriptTests
         Assert.Equal(m_Sql.ServerName, loaded.HdrRecord.Server)
         Assert.Equal({"dbo_Orders", "dbo_Customers"}, loaded.GetCmds.Cast(Of DataRowView).Select(Function(r) New RecordScriptCmd(r).Table))
         Assert.Null(New DBBUScript(Path.Combine(m_Folder, "none.sdbscript")).HdrRecord)
+        Dim noHeader As New DBBUScript
+        noHeader.Save(file)
+        loaded = New DBBUScript(file)
+        Assert.Null(loaded.HdrRecord)
+        Assert.False(loaded.IsHdrValid)
     End Sub
 
     Private Shared Sub SelectIn(ByVal cb As ComboBox, ByVal item As String)

@@ -101,7 +101,7 @@ End Module
 
 ''' <summary>
 ''' The SQL Server stand-in, started once for all the tests on a free port with its own data folder,
-''' holding the databases Sales, Many (six small tables) and Big (3000 rows).
+''' holding the databases Sales, Many (six small tables), Big (3000 rows) and Ledger (negative amounts).
 ''' </summary>
 Public Class SqlServerFixture
     Implements IDisposable
@@ -138,6 +138,8 @@ Public Class SqlServerFixture
         Execute("Big", "CREATE TABLE [dbo].[Numbers] ([ID] int, [Val] nvarchar(20));" &
                 "WITH RECURSIVE n(i) AS (SELECT 1 UNION ALL SELECT i + 1 FROM n WHERE i < 3000) " &
                 "INSERT INTO [dbo].[Numbers] SELECT i, 'value ' || i FROM n;")
+        Execute("Ledger", "CREATE TABLE [dbo].[Entries] ([Amount] decimal(10,2), [Rate] decimal(3,3));" &
+                "INSERT INTO [dbo].[Entries] VALUES (-12345678.90, -0.5);")
     End Sub
 
     ''' <summary>Creates the database (an empty file in the data folder) and runs the SQL in it.</summary>
