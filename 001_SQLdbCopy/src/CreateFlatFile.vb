@@ -128,6 +128,7 @@ Public Class CreateFlatFile
 
                 Dim iFFWidth As Integer = sti.scis(iCntr).MaxLength
                 Dim iFFPrec As Integer = sti.scis(iCntr).ColumnPrec
+                Dim iFFScale As Integer = sti.scis(iCntr).ColumnScale
                 Dim sFFColumn As String = sti.scis(iCntr).Column
                 Dim iHeaderLen As Integer = sFFColumn.Length
                 Dim sInputDataType As String = sti.scis(iCntr).DataType
@@ -142,7 +143,7 @@ Public Class CreateFlatFile
                 ' Precision raises the width even when an override set it. A sign takes one more
                 ' place, and a scale a decimal point, with a zero before it when all digits follow it.
                 If (iFFPrec > 0) Then
-                    If sti.scis(iCntr).ColumnScale > 0 Then iFFPrec += If(sti.scis(iCntr).ColumnScale < iFFPrec, 1, 2)
+                    If iFFScale > 0 Then iFFPrec += If(iFFScale < iFFPrec, 1, 2)
                     iFFPrec += 1
                     If iFFPrec > iFFWidth Then
                         iFFWidth = iFFPrec

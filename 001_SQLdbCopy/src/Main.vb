@@ -665,7 +665,6 @@ Public Class Main
                 Throw New Exception(My.Resources.MsgNoDBConnection)
             End If
             sqlData = GetSQLTableList(sConn)
-            sConn.Close()
 
             For Each tblInfo In sqlData
                 ' Four empty subitems are added, one for each column after the table name.

@@ -238,7 +238,7 @@ Public Class ListViewItemComparer
                     ' A version that does not parse stays Nothing, which sorts before any version.
                     Version.TryParse(sX, version1)
                     Version.TryParse(sY, version2)
-                    _result = If(version1 Is Nothing, If(version2 Is Nothing, 0, -1), version1.CompareTo(version2))
+                    _result = Generic.Comparer(Of Version).Default.Compare(version1, version2)
                     Exit Select
 
                 Case ColumnTypeIntegerTag
