@@ -203,15 +203,15 @@ Public Class CreateAccessDB
         m_nAccessTypes = m_TypesObjects.Length
         ' For example, 26 types of five entries each give 130 / 5 = 26. Integer division drops any
         ' incomplete trailing group.
-        m_nAccessTypes \= 5
+        m_nAccessTypes \= SQLtoAccessTypes.Elements
 
         ReDim m_AccessTypes(m_nAccessTypes - 1)
         For i = 0 To m_nAccessTypes - 1
-            m_AccessTypes(i).DataName = m_TypesObjects(i * 5).ToString
-            m_AccessTypes(i).DataType = CType(m_TypesObjects(i * 5 + 1), ADOX.DataTypeEnum)
-            m_AccessTypes(i).ColumnAttribute = CType(m_TypesObjects(i * 5 + 2), ADOX.ColumnAttributesEnum)
-            m_AccessTypes(i).AccessType = m_TypesObjects(i * 5 + 3).ToString
-            m_AccessTypes(i).OleType = CType(m_TypesObjects(i * 5 + 4), OleDbType)
+            m_AccessTypes(i).DataName = m_TypesObjects(i * SQLtoAccessTypes.Elements).ToString
+            m_AccessTypes(i).DataType = CType(m_TypesObjects(i * SQLtoAccessTypes.Elements + 1), ADOX.DataTypeEnum)
+            m_AccessTypes(i).ColumnAttribute = CType(m_TypesObjects(i * SQLtoAccessTypes.Elements + 2), ADOX.ColumnAttributesEnum)
+            m_AccessTypes(i).AccessType = m_TypesObjects(i * SQLtoAccessTypes.Elements + 3).ToString
+            m_AccessTypes(i).OleType = CType(m_TypesObjects(i * SQLtoAccessTypes.Elements + 4), OleDbType)
         Next
 
         m_sConnectionString = String.Format(My.Resources.AccessOLEConnectString, _DBName)
@@ -269,7 +269,7 @@ Public Class CreateAccessDB
         sqlc.Connection = connSQL
 
         If Not UseScriptFile Then
-            _lvi.SubItems(1).Text = sti.NumOfColumns.ToString
+            _lvi.SubItems(eLVColumns.Columns).Text = sti.NumOfColumns.ToString
         End If
         adoxTable = New ADOX.Table
         adoxTable.Name = sti.DisplayName
@@ -345,15 +345,15 @@ Public Class CreateAccessDB
             While drPK.Read
                 ' ReDim Preserve can only resize the last dimension, so rows grow along the second
                 ' index: sPK(field, row).
-                ReDim Preserve sPK(3, y)
-                sPK(0, y) = drPK(My.Resources.ConstTableName).ToString
-                sPK(1, y) = drPK(My.Resources.ConstIndexName).ToString
-                sPK(2, y) = (CType(drPK(My.Resources.ConstColumnNum), Integer).ToString)
-                sPK(3, y) = drPK(My.Resources.ConstColumnName).ToString
+                ReDim Preserve sPK(eIndexes.ArraySize, y)
+                sPK(eIndexes.TableName, y) = drPK(My.Resources.ConstTableName).ToString
+                sPK(eIndexes.IndexName, y) = drPK(My.Resources.ConstIndexName).ToString
+                sPK(eIndexes.IndexColumnNum, y) = CType(drPK(My.Resources.ConstColumnNum), Integer).ToString
+                sPK(eIndexes.ColumnName, y) = drPK(My.Resources.ConstColumnName).ToString
                 For k = 0 To sti.NumOfColumns - 1
                     ' A key column mapped to MEMO clears EmptyOK, and then no primary key is
                     ' created for this table at all.
-                    If sPK(3, y) = sti.api.apid(k).Column AndAlso sti.api.apid(k).OleType = OleDbType.LongVarWChar Then
+                    If sPK(eIndexes.ColumnName, y) = sti.api.apid(k).Column AndAlso sti.api.apid(k).OleType = OleDbType.LongVarWChar Then
                         EmptyOK = False
                         Exit For
                     End If
@@ -368,18 +368,18 @@ Public Class CreateAccessDB
                 adoxIndex = New ADOX.Index
                 ' The index name comes from the first row only. Every returned row is taken as a
                 ' column of that one key.
-                adoxIndex.Name = sPK(1, 0)
+                adoxIndex.Name = sPK(eIndexes.IndexName, 0)
                 ' For names over 64 characters, the counter, incremented once per index across all
                 ' tables, keeps truncated names distinct from each other.
-                If adoxIndex.Name.Length > 64 Then
+                If adoxIndex.Name.Length > cAccessNameMax Then
                     Sequence = My.Resources.AccessSequence
-                    adoxIndex.Name = adoxIndex.Name.Substring(0, 64 - Sequence.Length) & String.Format(Sequence, m_nIndexCounter)
+                    adoxIndex.Name = adoxIndex.Name.Substring(0, cAccessNameMax - Sequence.Length) & String.Format(Sequence, m_nIndexCounter)
                 End If
                 If Not UseScriptFile Then
-                    _lvi.SubItems(4).Text = adoxIndex.Name
+                    _lvi.SubItems(eLVColumns.PrimaryKey).Text = adoxIndex.Name
                 End If
                 For I = 0 To y - 1
-                    adoxIndex.Columns.Append(sPK(3, I), ADOX.DataTypeEnum.adVarWChar)
+                    adoxIndex.Columns.Append(sPK(eIndexes.ColumnName, I), ADOX.DataTypeEnum.adVarWChar)
                 Next
                 adoxIndex.PrimaryKey = True
                 adoxTable.Indexes.Append(adoxIndex)
@@ -391,7 +391,7 @@ Public Class CreateAccessDB
         sqlc.CommandText = String.Format(My.Resources.SQLSelectCount, sti.Schema, sti.Table)
         sti.NumOfRows = CInt(sqlc.ExecuteScalar)
         If Not UseScriptFile Then
-            _lvi.SubItems(2).Text = String.Format(My.Resources.FormatNumbers, sti.NumOfRows)
+            _lvi.SubItems(eLVColumns.RowCount).Text = String.Format(My.Resources.FormatNumbers, sti.NumOfRows)
         End If
 
         sqlc.Dispose()
@@ -403,7 +403,7 @@ Public Class CreateAccessDB
         sti.api.ProcedureName = c_PreProcedure & sti.DisplayName
         ' For example, TableNumber 7 gives the first 60 characters plus "0007", 64 characters in
         ' all.
-        If sti.api.ProcedureName.Length > 64 Then
+        If sti.api.ProcedureName.Length > cAccessNameMax Then
             sti.api.ProcedureName = sti.api.ProcedureName.Substring(0, 60) & Format(sti.TableNumber, "0000")
         End If
         ' For table T with columns A TEXT(10) and B LONG this builds: CREATE PROC [procT] ([pA]
@@ -481,7 +481,7 @@ Public Class CreateAccessDB
         ' Empty tables return early: no procedure is created and nothing is dropped.
         If sti.NumOfRows = 0 Then
             If Not UseScriptFile Then
-                _lvi.SubItems(3).Text = My.Resources.ConstZero
+                _lvi.SubItems(eLVColumns.Copied).Text = My.Resources.ConstZero
             End If
             Exit Sub
         End If
@@ -581,7 +581,7 @@ Public Class CreateAccessDB
                     dt.Clear()
                 End If
                 If Not UseScriptFile Then
-                    _lvi.SubItems(3).Text = String.Format(My.Resources.FormatNumbers, c)
+                    _lvi.SubItems(eLVColumns.Copied).Text = String.Format(My.Resources.FormatNumbers, c)
                 End If
                 Application.DoEvents()
             End If
@@ -611,7 +611,7 @@ Public Class CreateAccessDB
         sqlc = Nothing
 
         If Not UseScriptFile Then
-            _lvi.SubItems(3).Text = String.Format(My.Resources.FormatNumbers, c)
+            _lvi.SubItems(eLVColumns.Copied).Text = String.Format(My.Resources.FormatNumbers, c)
         End If
         Application.DoEvents()
     End Sub

@@ -16,7 +16,7 @@ Public Class CreateFlatFile
     Private m_fs As FileStream
     Private m_sw As StreamWriter
 
-    Private m_buType As Integer     ' Flat File is 1 and SQL Insert is 2
+    Private m_buType As Integer
 
 
     Const c_NoTime As String = " 00:00:00"
@@ -52,7 +52,7 @@ Public Class CreateFlatFile
         m_sServerName = _ServerName
 
         ' The type is checked before the file is opened, so a bad type creates no file.
-        If (_buType <> 1) And (_buType <> 2) Then
+        If (_buType <> eBackupType.CSVFlatFile) And (_buType <> eBackupType.SQLInsertFlatFile) Then
             Throw New Exception("Unknown FlatFile Type")
         End If
         m_buType = _buType
@@ -121,7 +121,7 @@ Public Class CreateFlatFile
 
         If UseScriptFile = False Then
             ' Subitems 1, 2 and 3 hold the column count, the row count and the rows written.
-            _lvi.SubItems(1).Text = (sti.NumOfColumns).ToString
+            _lvi.SubItems(eLVColumns.Columns).Text = sti.NumOfColumns.ToString
         End If
         If FFDelimited(_rsh) = False Then
             For iCntr = 0 To sti.NumOfColumns - 1
@@ -179,7 +179,7 @@ Public Class CreateFlatFile
                 sti.scis(iCntr).FlatFileFieldWidth = iHeaderLen
             Next
         End If
-        If m_buType = 1 Then
+        If m_buType = eBackupType.CSVFlatFile Then
             If FFColumnDetail(_rsh) Then
                 For iCntr = 0 To sti.NumOfColumns - 1
                     m_sw.Write(My.Resources.ConstColumnID & c_MakePretty & sti.scis(iCntr).ID.ToString)
@@ -194,7 +194,7 @@ Public Class CreateFlatFile
                 m_sw.WriteLine()
             End If
         End If
-        If m_buType = 2 Then
+        If m_buType = eBackupType.SQLInsertFlatFile Then
             m_sw.WriteLine(String.Format(My.Resources.MsgCommentTable, sti.Schema, sti.Table, m_sDatabaseName, m_sServerName))
             If FFSQLInsertUse(_rsh) Then
                 m_sw.WriteLine(String.Format(My.Resources.MsgUse, m_sDatabaseName))
@@ -212,10 +212,10 @@ Public Class CreateFlatFile
 
         'Insert column names if CSV or SQL
         sInsertColumns = String.Empty
-        If (m_buType = 2) OrElse FFWriteHeaders(_rsh) Then
+        If (m_buType = eBackupType.SQLInsertFlatFile) OrElse FFWriteHeaders(_rsh) Then
             For iCntr = 0 To sti.NumOfColumns - 1
                 Dim sColName As String = sti.scis(iCntr).Column
-                If m_buType = 2 Then
+                If m_buType = eBackupType.SQLInsertFlatFile Then
                     If sInsertColumns.Length > 0 Then
                         sInsertColumns &= c_Comma
                     End If
@@ -242,7 +242,7 @@ Public Class CreateFlatFile
                     End If
                 End If
             Next
-            If m_buType <> 2 Then
+            If m_buType <> eBackupType.SQLInsertFlatFile Then
                 m_sw.WriteLine()
             End If
         End If
@@ -251,7 +251,7 @@ Public Class CreateFlatFile
 
         sti.NumOfRows = CInt(pbCommand.ExecuteScalar())
         If UseScriptFile = False Then
-            _lvi.SubItems(2).Text = String.Format(My.Resources.FormatNumbers, sti.NumOfRows)
+            _lvi.SubItems(eLVColumns.RowCount).Text = String.Format(My.Resources.FormatNumbers, sti.NumOfRows)
         End If
 
         bEscaped = False
@@ -261,7 +261,7 @@ Public Class CreateFlatFile
         ' Minimum is 1, so an empty table skips the progress bar and the reader altogether.
         If sti.NumOfRows = 0 Then
             If UseScriptFile = False Then
-                _lvi.SubItems(3).Text = My.Resources.ConstZero
+                _lvi.SubItems(eLVColumns.Copied).Text = My.Resources.ConstZero
             End If
         Else
             _pbItem.Minimum = 1
@@ -274,7 +274,7 @@ Public Class CreateFlatFile
                 pbCommand.CommandText = String.Format(My.Resources.SQLSelectAll, sti.Schema, sti.Table)
             End If
 
-            If m_buType = 2 Then
+            If m_buType = eBackupType.SQLInsertFlatFile Then
                 ' The script records the select that produced its rows.
                 m_sw.WriteLine("-- " & pbCommand.CommandText)
             End If
@@ -300,7 +300,7 @@ Public Class CreateFlatFile
                         If bForceText = False Then
                             ' Dates must be quoted in insert statements even though flat files
                             ' leave them bare.
-                            If m_buType = 2 AndAlso sti.scis(iColumnCntr).DataType.Contains(My.Resources.ConstDate) Then
+                            If m_buType = eBackupType.SQLInsertFlatFile AndAlso sti.scis(iColumnCntr).DataType.Contains(My.Resources.ConstDate) Then
                                 bForceText = True
                             End If
                         End If
@@ -327,7 +327,7 @@ Public Class CreateFlatFile
                             End If
                         End If
 
-                        If m_buType = 2 Then
+                        If m_buType = eBackupType.SQLInsertFlatFile Then
                             If sColumns.Length > 0 Then
                                 sColumns = sColumns & c_Comma
                             End If
@@ -380,7 +380,7 @@ Public Class CreateFlatFile
                         End If
                     Next
 
-                    If m_buType = 2 Then
+                    If m_buType = eBackupType.SQLInsertFlatFile Then
                         m_sw.Write(String.Format(My.Resources.msgSQLInsert, sti.Schema, sti.Table, sInsertColumns, sColumns))
                     End If
 
@@ -397,7 +397,7 @@ Public Class CreateFlatFile
                             _pbItem.Value = iCntr
                         End If
                         If UseScriptFile = False Then
-                            _lvi.SubItems(3).Text = String.Format(My.Resources.FormatNumbers, iCntr)
+                            _lvi.SubItems(eLVColumns.Copied).Text = String.Format(My.Resources.FormatNumbers, iCntr)
                         End If
                         Application.DoEvents()
                     End If
@@ -413,7 +413,7 @@ Public Class CreateFlatFile
             End Try
         End If
 
-        If m_buType = 2 Then
+        If m_buType = eBackupType.SQLInsertFlatFile Then
             If sti.SetIdentity Then
                 If FFSQLInsertSetIdentityInsert(_rsh) Then
                     m_sw.WriteLine(String.Format(My.Resources.MsgSetIdentityInsert, sti.Schema, sti.Table, "Off"))
@@ -426,7 +426,7 @@ Public Class CreateFlatFile
         pbCommand.Dispose()
 
         If UseScriptFile = False Then
-            _lvi.SubItems(3).Text = String.Format(My.Resources.FormatNumbers, iCntr)
+            _lvi.SubItems(eLVColumns.Copied).Text = String.Format(My.Resources.FormatNumbers, iCntr)
         End If
 
         Application.DoEvents()

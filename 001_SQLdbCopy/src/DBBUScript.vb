@@ -124,10 +124,10 @@ Public Class DBBUScript
         Dim bIsValid As Boolean = True
         If _recHdr.Server.Length = 0 Then bIsValid = False
         If _recHdr.Database.Length = 0 Then bIsValid = False
-        ' Authentication 1 needs a user name. Other values do not.
-        If _recHdr.Authentication = 1 AndAlso _recHdr.UserName.Length = 0 Then bIsValid = False
-        ' BackupType must be 0, 1 or 2.
-        If _recHdr.BackupType < 0 OrElse 2 < _recHdr.BackupType Then bIsValid = False
+        ' SQL Server authentication needs a user name. Windows authentication does not.
+        If _recHdr.Authentication = eAuthentication.SQLServerAuthentication AndAlso _recHdr.UserName.Length = 0 Then bIsValid = False
+        ' BackupType must be one of the backup types.
+        If _recHdr.BackupType < eBackupType.MinimumBackupType OrElse eBackupType.MaximumBackupType < _recHdr.BackupType Then bIsValid = False
         Return bIsValid
     End Function
 #Region "Command Validators"

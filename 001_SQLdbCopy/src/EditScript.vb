@@ -268,7 +268,7 @@ Public Class EditScript
 
       ' "*" is offered first as the whole-table choice. For "*", the column handler disables the
       ' condition and filter, and Add does not require a condition.
-      cbColumns.Items.Add("*")
+      cbColumns.Items.Add(DBBUScript.cAsterisk)
       Dim sci As SQLColumnInfo
       For Each sci In m_stiEdit.scis
         cbColumns.Items.Add(sci.Column)
@@ -301,7 +301,7 @@ Public Class EditScript
       m_sciEdit = dbScript.FindColumn(cbColumns.Text, m_stiEdit)
       If m_sciEdit.Column Is Nothing Then Throw New Exception("Column not found")
 
-      If m_sciEdit.Column = "*" Then
+      If m_sciEdit.Column = DBBUScript.cAsterisk Then
         lblColumnType.Text = "All Rows"
         cbConditions.Enabled = False
         txtFilter.Enabled = False
@@ -339,7 +339,7 @@ Public Class EditScript
       lblAND.Visible = False
       lblFilter.Visible = False
 
-      If cbConditions.Text = "BETWEEN" Then
+      If cbConditions.Text = DBBUScript.cBetween Then
         txtBetween1.Visible = True
         txtBetween2.Visible = True
         lblFilter.Visible = True
@@ -394,7 +394,7 @@ Public Class EditScript
       End If
 
       ' A condition is required for every column except "*".
-      If cbConditions.SelectedIndex < 0 AndAlso cbColumns.Text <> "*" Then
+      If cbConditions.SelectedIndex < 0 AndAlso cbColumns.Text <> DBBUScript.cAsterisk Then
         cbConditions.Focus()
         Throw New Exception("Condition Required.")
       End If
@@ -461,10 +461,10 @@ Public Class EditScript
     _rsc.Column = cbColumns.Text
     _rsc.Condition = cbConditions.Text
 
-    If cbConditions.Text = "BETWEEN" Then
+    If cbConditions.Text = DBBUScript.cBetween Then
       ' This "low AND high" layout must stay in step with the split in PopulateCommandEdit, or an
       ' edited BETWEEN command will not reload into the two boxes.
-      _rsc.Filter = txtBetween1.Text.Trim & " AND " & txtBetween2.Text.Trim
+      _rsc.Filter = txtBetween1.Text.Trim & DBBUScript.cAnd & txtBetween2.Text.Trim
     Else
       _rsc.Filter = txtFilter.Text.Trim
     End If
@@ -490,8 +490,8 @@ Public Class EditScript
         'A filename is required for this to complete
         Dim sfd As New SaveFileDialog
         sfd.InitialDirectory = ScriptFolder
-        sfd.Filter = "SQLDBCopy Scripts (*.sdbscript)|*.sdbscript|XML Files (*.xml)|*.xml|All Files (*.*)|*.* "
-        sfd.FilterIndex = 1
+        sfd.Filter = Main.g_ScriptFilter
+        sfd.FilterIndex = Main.g_ScriptFilterIndex
         sfd.AddExtension = True
         sfd.OverwritePrompt = True
         sfd.RestoreDirectory = True
@@ -791,15 +791,15 @@ Public Class EditScript
     ' The condition is upper-cased so the "BETWEEN" test below matches regardless of how it was
     ' stored.
     If st IsNot Nothing Then cbConditions.Text = st.ToUpper
-    If cbConditions.Text = "BETWEEN" Then
+    If cbConditions.Text = DBBUScript.cBetween Then
       ' The BETWEEN filter is stored as "low AND high", so it is split at the first " AND ". The
       ' search runs on an upper-cased copy, which lets a lower-case "and" match, but the parts are
       ' cut from the original text. For example, "1 AND 10" gives n = 1, so the fields get "1" and
       ' "10". If n is -1, or 0 when the text starts with " AND ", both BETWEEN fields stay empty.
-      Dim n As Integer = _rsc.Filter.ToUpper.IndexOf(" AND ")
+      Dim n As Integer = _rsc.Filter.ToUpper.IndexOf(DBBUScript.cAnd)
       If n > 0 Then
         txtBetween1.Text = _rsc.Filter.Substring(0, n)
-        txtBetween2.Text = _rsc.Filter.Substring(n + " AND ".Length)
+        txtBetween2.Text = _rsc.Filter.Substring(n + DBBUScript.cAnd.Length)
       End If
     Else
       txtFilter.Text = _rsc.Filter

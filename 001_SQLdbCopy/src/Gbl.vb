@@ -32,7 +32,7 @@ Module Gbl
         TableName = 0
         Columns = 1
         RowCount = 2
-        Rows = 3
+        Copied = 3
         PrimaryKey = 4
     End Enum 'eLVColumns
 
@@ -1432,9 +1432,9 @@ Module Gbl
             For Each lvItem As System.Windows.Forms.ListViewItem In _lv.CheckedItems
                 ' Write to log
                 Dim sLogMessage As String = String.Format(My.Resources.FormatDateTimeFilename, Now) + _
-                ": " + lvItem.SubItems(0).Text + " | Columns: " + lvItem.SubItems(1).Text + _
-                " | Rows: " + lvItem.SubItems(2).Text + " | Copied: " + lvItem.SubItems(3).Text + _
-                " | Key: " + lvItem.SubItems(4).Text
+                ": " + lvItem.SubItems(eLVColumns.TableName).Text + " | Columns: " + lvItem.SubItems(eLVColumns.Columns).Text + _
+                " | Rows: " + lvItem.SubItems(eLVColumns.RowCount).Text + " | Copied: " + lvItem.SubItems(eLVColumns.Copied).Text + _
+                " | Key: " + lvItem.SubItems(eLVColumns.PrimaryKey).Text
                 m_swLogFile.WriteLine(sLogMessage)
             Next
             m_swLogFile.Flush()

@@ -177,10 +177,10 @@ Public Class Main
         ' Look for command line arguments
         For Each CmdLineValue In My.Application.CommandLineArgs
             ' Command line switches
-            If CmdLineValue = "-a" Then All = True
-            If CmdLineValue = "-l" Then LogMessages = True
-            If CmdLineValue = "-q" Then Quiet = True
-            If CmdLineValue = "-s" Then StopAfterBackup = True
+            If CmdLineValue = cCmdAll Then All = True
+            If CmdLineValue = cCmdLogMessages Then LogMessages = True
+            If CmdLineValue = cCmdQuiet Then Quiet = True
+            If CmdLineValue = cCmdStopAfterBackup Then StopAfterBackup = True
 
             ' Command line arguments
             sParts = CmdLineValue.Split("="c)
@@ -190,32 +190,32 @@ Public Class Main
             ' comparing.
             If sParts.Length = 2 Then
                 sName = sParts(0)
-                If sName = "-srv" Then
+                If sName = cCmdServer Then
                     Server = sParts(1)
                     FillInConnectionInfo()
-                ElseIf sName = "-db" Then
+                ElseIf sName = cCmdDB Then
                     Database = sParts(1)
                     FillInConnectionInfo()
-                ElseIf sName = "-t" Then
+                ElseIf sName = cCmdType Then
                     ' Back Up Type
                     If sParts(1).ToLower = My.Resources.ConstAccessDBShort Then
                         ' These indexes must match the order of the items added to cbBackupType
                         ' and the cases in DoBackup: 0 is Access, 1 is CSV flat file, 2 is SQL
                         ' insert file. An unknown type is reported and BackupType keeps its
                         ' earlier value.
-                        BackupType = 0
+                        BackupType = eBackupType.AccessDatabase
                     ElseIf sParts(1).ToLower = My.Resources.ConstFlatFileShort Then
-                        BackupType = 1
+                        BackupType = eBackupType.CSVFlatFile
                     ElseIf sParts(1).ToLower = My.Resources.ConstSQLInsertShort Then
-                        BackupType = 2
+                        BackupType = eBackupType.SQLInsertFlatFile
                     Else
                         sMessage = String.Format(My.Resources.MsgUnknownBUType, sParts(1))
                         DisplayMsg(sMessage)
                     End If
                     FillInBackupInfo()
-                ElseIf sName = "-tbl" Then
+                ElseIf sName = cCmdTbl Then
                     Table = sParts(1)
-                ElseIf sName = "-scr" Then
+                ElseIf sName = cCmdScriptFile Then
                     ScriptFile = sParts(1)
                 End If
             End If
@@ -426,7 +426,7 @@ Public Class Main
     Private Sub FillInBackupInfo()
         ' The range 0 to 2 matches the three items in cbBackupType. A larger value would make
         ' SelectedIndex throw, so this method throws its own message first.
-        If BackupType < 0 OrElse BackupType > 2 Then
+        If BackupType < eBackupType.MinimumBackupType OrElse BackupType > eBackupType.MaximumBackupType Then
             Throw New Exception(String.Format(My.Resources.MsgUnknownBUType, BackupType))
         End If
 
@@ -597,19 +597,19 @@ Public Class Main
         pbOverall.Value = 0
 
         Dim sMessage As String = String.Empty
-        Dim nBackupType As Integer = CInt(cbBackupType.SelectedIndex)
+        Dim nBackupType As Integer = cbBackupType.SelectedIndex
 
         ' A script without a header keeps the chosen type; the backup then reports the missing header.
         If UseScriptFile AndAlso dbScript.HdrRecord IsNot Nothing Then nBackupType = dbScript.HdrRecord.BackupType
 
         Select Case nBackupType
-            Case 0
+            Case eBackupType.AccessDatabase
                 sMessage = CreateTheAccessDatabase()
 
-            Case 1
+            Case eBackupType.CSVFlatFile
                 sMessage = CreateTheFlatFile(eBackupType.CSVFlatFile)
 
-            Case 2
+            Case eBackupType.SQLInsertFlatFile
                 sMessage = CreateTheFlatFile(eBackupType.SQLInsertFlatFile)
 
             Case Else
@@ -1268,13 +1268,13 @@ Public Class Main
             ' An entry is accepted only when it splits into exactly eMRUDB.Length fields, which is
             ' 5. Anything else, such as an entry saved with a different field count, is removed
             ' from the menu and the registry before the error is shown.
-            If itms.Length = CInt(eMRUDB.Length) Then
-                Server = itms(CInt(eMRUDB.ServerName)).Trim()
-                Database = itms(CInt(eMRUDB.DatabaseName)).Trim
-                Username = itms(CInt(eMRUDB.UserName)).Trim
-                Password = itms(CInt(eMRUDB.Password)).Trim
+            If itms.Length = eMRUDB.Length Then
+                Server = itms(eMRUDB.ServerName).Trim()
+                Database = itms(eMRUDB.DatabaseName).Trim
+                Username = itms(eMRUDB.UserName).Trim
+                Password = itms(eMRUDB.Password).Trim
                 ' A non-numeric authentication field throws here, and the Catch below reports it.
-                Authentication = CInt(itms(CInt(eMRUDB.Authentication)))
+                Authentication = CInt(itms(eMRUDB.Authentication))
 
                 sqlConn = GetSQLConnection(Database, True)
 

@@ -62,7 +62,7 @@ Public Class General
     End Sub
     Public Shared Function AskAgain(ByVal _msg As String, ByVal _Caption As String) As Windows.Forms.DialogResult
         ' CrLf puts the question on its own line. Yes is the default.
-        Return MessageBox.Show(_msg + Chr(13) + Chr(10) + "Try Again?", _Caption, MessageBoxButtons.YesNo, MessageBoxIcon.Warning, MessageBoxDefaultButton.Button1)
+        Return MessageBox.Show(_msg + vbCrLf + "Try Again?", _Caption, MessageBoxButtons.YesNo, MessageBoxIcon.Warning, MessageBoxDefaultButton.Button1)
     End Function
     Public Shared Function AskYesNo(ByVal _msg As String, ByVal _Caption As String, Optional ByVal _mbdb2 As Boolean = True) As Windows.Forms.DialogResult
         ' No is the default unless _mbdb2 is False, so pressing Enter declines.
