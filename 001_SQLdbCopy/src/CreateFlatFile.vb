@@ -96,7 +96,7 @@ Public Class CreateFlatFile
         Application.DoEvents()
         Dim bEscaped As Boolean
         Dim sbldInsertColumns As New Text.StringBuilder
-        Dim pbCommand As SqlCommand
+        Dim sqlc As SqlCommand
         Dim iCntr As Integer
         Dim sSQL As String
         Dim sInsertColumns As String
@@ -115,9 +115,9 @@ Public Class CreateFlatFile
             sti = CType(_lvi.Tag, SQLTableInfo)
         End If
         sSQL = ""
-        pbCommand = New SqlCommand
-        pbCommand.CommandType = CommandType.Text
-        pbCommand.Connection = _connSQL
+        sqlc = New SqlCommand
+        sqlc.CommandType = CommandType.Text
+        sqlc.Connection = _connSQL
 
         If UseScriptFile = False Then
             ' Subitems 1, 2 and 3 hold the column count, the row count and the rows written.
@@ -161,8 +161,8 @@ Public Class CreateFlatFile
                 ElseIf IsColumnText(sti.scis(iCntr)) And iFFWidth < 1 Then
                     sSQL = String.Format(My.Resources.SQLSelectDataLength, sFFColumn, sti.Schema, sti.Table)
 
-                    pbCommand.CommandText = sSQL
-                    iFFWidth = CInt(pbCommand.ExecuteScalar)
+                    sqlc.CommandText = sSQL
+                    iFFWidth = CInt(sqlc.ExecuteScalar)
                     ' Halved for types starting with "n", matching two bytes per character in the
                     ' Unicode types; 200 becomes 100.
                     If sInputDataType.StartsWith("n") Then
@@ -247,9 +247,9 @@ Public Class CreateFlatFile
             End If
         End If
 
-        pbCommand.CommandText = String.Format(My.Resources.SQLSelectCount, sti.Schema, sti.Table)
+        sqlc.CommandText = String.Format(My.Resources.SQLSelectCount, sti.Schema, sti.Table)
 
-        sti.NumOfRows = CInt(pbCommand.ExecuteScalar())
+        sti.NumOfRows = CInt(sqlc.ExecuteScalar())
         If UseScriptFile = False Then
             _lvi.SubItems(eLVColumns.RowCount).Text = String.Format(My.Resources.FormatNumbers, sti.NumOfRows)
         End If
@@ -269,21 +269,21 @@ Public Class CreateFlatFile
             _pbItem.Value = 1
 
             If UseScriptFile Then
-                pbCommand.CommandText = dbScript.FormatSQLSelect(_rsc, sti, _rsc.sci)
+                sqlc.CommandText = dbScript.FormatSQLSelect(_rsc, sti, _rsc.sci)
             Else
-                pbCommand.CommandText = String.Format(My.Resources.SQLSelectAll, sti.Schema, sti.Table)
+                sqlc.CommandText = String.Format(My.Resources.SQLSelectAll, sti.Schema, sti.Table)
             End If
 
             If m_buType = eBackupType.SQLInsertFlatFile Then
                 ' The script records the select that produced its rows.
-                m_sw.WriteLine("-- " & pbCommand.CommandText)
+                m_sw.WriteLine("-- " & sqlc.CommandText)
             End If
 
-            Dim pbReader As SqlDataReader = Nothing
+            Dim sqlreader As SqlDataReader = Nothing
             Try
-                pbReader = pbCommand.ExecuteReader()
+                sqlreader = sqlc.ExecuteReader()
 
-                While pbReader.Read
+                While sqlreader.Read
                     ' Exit Try leaves the row loop but the rest of the method still runs, so a
                     ' cancelled SQL script still gets its IDENTITY_INSERT Off and GO lines after
                     ' the rows already written.
@@ -295,7 +295,7 @@ Public Class CreateFlatFile
 
                     ' Reader columns are matched to sti.scis by position, so the select must
                     ' return the columns in the same order and no more of them.
-                    For iColumnCntr As Integer = 0 To pbReader.FieldCount - 1
+                    For iColumnCntr As Integer = 0 To sqlreader.FieldCount - 1
                         bForceText = IsColumnText(sti.scis(iColumnCntr))
                         If bForceText = False Then
                             ' Dates must be quoted in insert statements even though flat files
@@ -306,8 +306,8 @@ Public Class CreateFlatFile
                         End If
 
                         Dim sOutputInfo As String = ""
-                        If pbReader.Item(iColumnCntr) IsNot DBNull.Value Then
-                            sOutputInfo = pbReader.Item(iColumnCntr).ToString()
+                        If sqlreader.Item(iColumnCntr) IsNot DBNull.Value Then
+                            sOutputInfo = sqlreader.Item(iColumnCntr).ToString()
                         End If
 
                         If sti.scis(iColumnCntr).DataType.Contains(My.Resources.ConstDate) Then
@@ -407,8 +407,8 @@ Public Class CreateFlatFile
                 Throw New Exception("Copy to Flat File: " & ex.Message)
 
             Finally
-                If pbReader IsNot Nothing Then
-                    pbReader.Close()
+                If sqlreader IsNot Nothing Then
+                    sqlreader.Close()
                 End If
             End Try
         End If
@@ -423,7 +423,7 @@ Public Class CreateFlatFile
             m_sw.WriteLine("GO")
         End If
 
-        pbCommand.Dispose()
+        sqlc.Dispose()
 
         If UseScriptFile = False Then
             _lvi.SubItems(eLVColumns.Copied).Text = String.Format(My.Resources.FormatNumbers, iCntr)

@@ -113,11 +113,11 @@ Public Class DBBUScript
         m_dtCommand.Rows.Add(_rsc.Row)
     End Sub
     Public Function GetCmds() As DataView
-        Dim drv As DataView = m_dtCommand.DefaultView
+        Dim dvCmds As DataView = m_dtCommand.DefaultView
         ' Commands run in sequence order, then by table name when sequences are equal.
-        drv.Sort = RecordScriptCmd.cSequence & c_AscendingComma & " " & _
+        dvCmds.Sort = RecordScriptCmd.cSequence & c_AscendingComma & " " & _
             RecordScriptCmd.cTable & c_Ascending
-        Return drv
+        Return dvCmds
     End Function
 #End Region
     Public Function ValidHeader(ByVal _recHdr As RecordScriptHdr) As Boolean

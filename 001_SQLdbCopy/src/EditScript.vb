@@ -162,12 +162,12 @@ Public Class EditScript
         cbConditions.Items.Add(st)
       Next
 
-      Dim sci As New SQLConnectInfo
-      sci.Server = dbScript.HdrRecord.Server
-      sci.Database = dbScript.HdrRecord.Database
-      sci.UserName = dbScript.HdrRecord.UserName
-      sci.Password = dbScript.HdrRecord.Password
-      sci.Authentication = dbScript.HdrRecord.Authentication
+      Dim connectInfo As New SQLConnectInfo
+      connectInfo.Server = dbScript.HdrRecord.Server
+      connectInfo.Database = dbScript.HdrRecord.Database
+      connectInfo.UserName = dbScript.HdrRecord.UserName
+      connectInfo.Password = dbScript.HdrRecord.Password
+      connectInfo.Authentication = dbScript.HdrRecord.Authentication
 
       'Get a list of Tables
       m_stiEdit = New SQLTableInfo
@@ -177,7 +177,7 @@ Public Class EditScript
       ClearLabels()
 
       'And Get a list of Columns
-      Dim sqlcn As Data.SqlClient.SqlConnection = GetSQLConnection(sci, True)
+      Dim sqlcn As Data.SqlClient.SqlConnection = GetSQLConnection(connectInfo, True)
       If sqlcn Is Nothing Then Throw New Exception(My.Resources.MsgNoDBConnection)
       Try
         dbScript.stis = GetSQLTableList(sqlcn)

@@ -962,7 +962,7 @@ Module Gbl
         Return GetSQLConnection(New SQLConnectInfo With {.Server = Server, .Database = _DataBase, .UserName = Username, .Password = Password, .Authentication = Authentication}, _ShowErrors)
     End Function
 
-    Public Function GetSQLConnection(ByVal _sci As SQLConnectInfo, Optional ByVal _ShowErrors As Boolean = False) As SqlConnection
+    Public Function GetSQLConnection(ByVal _connectInfo As SQLConnectInfo, Optional ByVal _ShowErrors As Boolean = False) As SqlConnection
         Dim sConnection As String
         Dim nAuthentication As Integer
         Dim sUsername As String
@@ -970,12 +970,12 @@ Module Gbl
 
         Dim connSQL As SqlConnection = Nothing
 
-        Dim sServer As String = _sci.Server
-        nAuthentication = _sci.Authentication
-        sUsername = _sci.UserName
+        Dim sServer As String = _connectInfo.Server
+        nAuthentication = _connectInfo.Authentication
+        sUsername = _connectInfo.UserName
         ' The password arrives in the form DecryptText expects and is decrypted only here, just
         ' before it goes into the connection string.
-        sPassword = Utilities.DecryptText(_sci.Password)
+        sPassword = Utilities.DecryptText(_connectInfo.Password)
 
         ' An empty server returns Nothing before any connection string is built. Messages are
         ' shown only when _ShowErrors is set.
@@ -990,8 +990,8 @@ Module Gbl
 
         ' Without a database the connection string has no database part, so the login's default
         ' database is used.
-        If _sci.Database.Length > 0 Then
-            sConnection += String.Format(My.Resources.CSDatabase, _sci.Database)
+        If _connectInfo.Database.Length > 0 Then
+            sConnection += String.Format(My.Resources.CSDatabase, _connectInfo.Database)
         End If
 
         If nAuthentication = eAuthentication.WindowsAuthentication Then
@@ -1033,48 +1033,48 @@ Module Gbl
     ''' closed before returning, so the connection is free for the next command.
     ''' </summary>
     Public Function GetSQLDataBaseList(ByVal _connSQL As SqlConnection) As String()
-        Dim sb() As String = {}
+        Dim sDBs() As String = {}
         Dim nIndex As Integer = 0
 
-        Dim cmds As New SqlClient.SqlCommand
-        cmds.CommandType = CommandType.Text
+        Dim sqlc As New SqlClient.SqlCommand
+        sqlc.CommandType = CommandType.Text
         ' Version 9 and above reads sys.sysdatabases; lower versions, and a version of 0, read
         ' dbo.sysdatabases.
         If ConnectionServerVersion(_connSQL) < 9 Then
-            cmds.CommandText = String.Format(My.Resources.SQLSelectAllDBList, "dbo.sysdatabases")
+            sqlc.CommandText = String.Format(My.Resources.SQLSelectAllDBList, "dbo.sysdatabases")
         Else
-            cmds.CommandText = String.Format(My.Resources.SQLSelectAllDBList, "sys.sysdatabases")
+            sqlc.CommandText = String.Format(My.Resources.SQLSelectAllDBList, "sys.sysdatabases")
         End If
 
-        cmds.Connection = _connSQL
-        Dim sdrdr As SqlClient.SqlDataReader = cmds.ExecuteReader()
+        sqlc.Connection = _connSQL
+        Dim sdrdr As SqlClient.SqlDataReader = sqlc.ExecuteReader()
         Dim sDB As String
         While sdrdr.Read()
             sDB = sdrdr("name").ToString
-            ReDim Preserve sb(nIndex)
-            sb(nIndex) = sDB
+            ReDim Preserve sDBs(nIndex)
+            sDBs(nIndex) = sDB
             nIndex += 1
         End While
 
         ' Cleanup
         sdrdr.Close()
-        cmds = Nothing
+        sqlc = Nothing
 
-        Array.Sort(sb)
+        Array.Sort(sDBs)
 
-        Return sb
+        Return sDBs
     End Function
 
     Public Function GetSQLTableList(ByVal _connSQL As SqlConnection) As SQLTableInfo()
         Dim sTables() As SQLTableInfo = {}
         Dim nIndex As Integer = 0
 
-        Dim cmds As New SqlClient.SqlCommand
+        Dim sqlc As New SqlClient.SqlCommand
         Dim sdrdr As SqlClient.SqlDataReader
 
         Dim sSelectCommand As String = ""
-        cmds.CommandType = CommandType.Text
-        cmds.Connection = _connSQL
+        sqlc.CommandType = CommandType.Text
+        sqlc.Connection = _connSQL
 
         ' Major version 9 and above uses the newer queries. Anything lower uses the older ones,
         ' including the 0 returned when no version can be read.
@@ -1083,9 +1083,9 @@ Module Gbl
         Else
             sSelectCommand = My.Resources.SQLTableList9
         End If
-        cmds.CommandText = sSelectCommand
+        sqlc.CommandText = sSelectCommand
 
-        sdrdr = cmds.ExecuteReader()
+        sdrdr = sqlc.ExecuteReader()
         While sdrdr.Read()
             ReDim Preserve sTables(nIndex)
 
@@ -1111,7 +1111,7 @@ Module Gbl
 
         ' Cleanup
         sdrdr.Close()
-        cmds = Nothing
+        sqlc = Nothing
 
         ' Column lists are fetched only after the table reader is closed. A SqlConnection without
         ' multiple active result sets allows only one open reader at a time.
@@ -1145,7 +1145,7 @@ Module Gbl
     End Function
 
     Public Function GetSQLColumnList(ByVal _connSQL As SqlConnection, ByVal _Schema As String, ByVal _Table As String) As SQLColumnInfo()
-        Dim cmds As New SqlClient.SqlCommand
+        Dim sqlc As New SqlClient.SqlCommand
         Dim sdrdr As SqlClient.SqlDataReader
         Dim sci() As SQLColumnInfo
 
@@ -1153,8 +1153,8 @@ Module Gbl
         Dim nVersion As Integer
 
 
-        cmds.CommandType = CommandType.Text
-        cmds.Connection = _connSQL
+        sqlc.CommandType = CommandType.Text
+        sqlc.Connection = _connSQL
         nVersion = ConnectionServerVersion(_connSQL)
 
         If nVersion < 9 Then
@@ -1162,8 +1162,8 @@ Module Gbl
         Else
             sSelectCommand = String.Format(My.Resources.SQLColumnList9, _Schema, _Table)
         End If
-        cmds.CommandText = sSelectCommand
-        sdrdr = cmds.ExecuteReader()
+        sqlc.CommandText = sSelectCommand
+        sdrdr = sqlc.ExecuteReader()
 
         ' Load the columns array
         sci = GetSQLColumnList(sdrdr)
@@ -1171,7 +1171,7 @@ Module Gbl
         ' Clean up
         sdrdr.Close()
         sdrdr = Nothing
-        cmds = Nothing
+        sqlc = Nothing
 
         Return sci
     End Function

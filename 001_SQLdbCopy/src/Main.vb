@@ -646,7 +646,7 @@ Public Class Main
     End Sub
 
     Private Sub DoListAvailableTables()
-        Dim sConn As SqlConnection = Nothing
+        Dim sqlConn As SqlConnection = Nothing
         Dim sqlData As SQLTableInfo()
         Dim tblInfo As SQLTableInfo
 
@@ -660,11 +660,11 @@ Public Class Main
 
             lvTables.Items.Clear()
 
-            sConn = GetSQLConnection(Database, True)
-            If sConn Is Nothing Then
+            sqlConn = GetSQLConnection(Database, True)
+            If sqlConn Is Nothing Then
                 Throw New Exception(My.Resources.MsgNoDBConnection)
             End If
-            sqlData = GetSQLTableList(sConn)
+            sqlData = GetSQLTableList(sqlConn)
 
             For Each tblInfo In sqlData
                 ' Four empty subitems are added, one for each column after the table name.
@@ -694,7 +694,7 @@ Public Class Main
         Catch excp As Exception
             DisplayMsg(excp.Message)
         Finally
-            If sConn IsNot Nothing Then sConn.Close()
+            If sqlConn IsNot Nothing Then sqlConn.Close()
             Me.UseWaitCursor = False
         End Try
     End Sub
