@@ -2,7 +2,6 @@ Imports System.IO
 Imports System.Data.SqlClient
 Imports System.Data.OleDb
 Imports System.Data.SqlTypes
-Imports System.EventArgs
 
 Public Class CreateAccessDB
     ''' <summary>
@@ -43,8 +42,6 @@ Public Class CreateAccessDB
     Const c_RightBracket As String = "]"
     Const c_RightBracketSpace As String = "] "
     Const c_RightBracketComma As String = "],"
-
-    Dim x As OleDbType
 
     ''' <summary>
     ''' Each type takes five entries in this order: SQL Server type name, ADOX column type, column

@@ -46,7 +46,6 @@ Public Class CreateFlatFile
 #Region "Methods"
     Public Sub New(ByVal _FFName As String, ByVal _buType As Integer, ByVal _OutputToIndividual As Boolean, ByVal _DatabaseName As String, ByVal _ServerName As String)
         Cancel = False
-        Dim sMsg As String
         m_FFName = _FFName
         m_sDatabaseName = _DatabaseName
         m_sServerName = _ServerName
@@ -70,8 +69,7 @@ Public Class CreateFlatFile
                 m_sw.WriteLine()
             End If
         Catch ex As Exception
-            sMsg = ex.Message
-            Throw New Exception("Creating Flat File: " & sMsg)
+            Throw New Exception("Creating Flat File: " & ex.Message)
         End Try
 
 
@@ -80,15 +78,13 @@ Public Class CreateFlatFile
     ''' Closing the writer also closes the underlying FileStream.
     ''' </summary>
     Public Sub CloseFlatFile()
-        Dim sMsg As String
         Try
             If m_sw IsNot Nothing Then
                 m_sw.Flush()
                 m_sw.Close()
             End If
         Catch ex As Exception
-            sMsg = ex.Message
-            Throw New System.Exception("Closing Flat File: " & sMsg)
+            Throw New System.Exception("Closing Flat File: " & ex.Message)
         End Try
     End Sub
 

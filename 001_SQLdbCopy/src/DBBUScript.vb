@@ -93,8 +93,7 @@ Public Class DBBUScript
         m_dtHeader.Rows.Add(_recHdr.Row)
     End Sub
     Public Function GetHdrs() As DataView
-        Dim rdv As DataView = m_dtHeader.DefaultView
-        Return rdv
+        Return m_dtHeader.DefaultView
     End Function
     Public Function GetHdr(ByVal _ID As Integer) As RecordScriptHdr
         If m_dtHeader Is Nothing Then Return Nothing
@@ -361,8 +360,7 @@ Public Class DBBUScript
     End Sub
     Private Sub NewCommon()
         m_sFilename = String.Empty
-        Dim sPropName As String = My.Application.Info.ProductName.ToString
-        m_ds = New DataSet(sPropName)
+        m_ds = New DataSet(My.Application.Info.ProductName)
         Try
             m_dtHeader = SetSchema(m_ds, "Hdr", RecordScriptHdr.TableFields, RecordScriptHdr.TableTypes, RecordScriptHdr.TableKeys)
             m_dtCommand = SetSchema(m_ds, "Cmd", RecordScriptCmd.TableFields, RecordScriptCmd.TableTypes, RecordScriptCmd.TableKeys)
@@ -510,19 +508,15 @@ Public Class RecordScriptCmd
         ValidCommand = False
         ' A new record counts as invalid until ValidCommand runs on it.
         CommandError = c_CommandNotValidated
-        Dim sti As SQLTableInfo = Nothing
-        Me.sti = sti
-        Dim sci As SQLColumnInfo = Nothing
-        Me.sci = sci
+        Me.sti = Nothing
+        Me.sci = Nothing
     End Sub
     Public Sub New(ByVal _drv As DataRowView)
         m_dr = _drv.Row
         ValidCommand = False
         CommandError = c_CommandNotValidated
-        Dim sti As SQLTableInfo = Nothing
-        Me.sti = sti
-        Dim sci As SQLColumnInfo = Nothing
-        Me.sci = sci
+        Me.sti = Nothing
+        Me.sci = Nothing
     End Sub
 End Class
 #End Region

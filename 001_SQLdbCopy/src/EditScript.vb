@@ -385,14 +385,6 @@ Public Class EditScript
         Throw New Exception("Column Required.")
       End If
 
-      'Determine, is the column DateTime or text?
-      Dim b As Boolean = False
-      If m_sciEdit.Column <> "*" Then
-        If IsColumnText(m_sciEdit) Then
-          b = True
-        End If
-      End If
-
       ' A condition is required for every column except "*".
       If cbConditions.SelectedIndex < 0 AndAlso cbColumns.Text <> DBBUScript.cAsterisk Then
         cbConditions.Focus()
@@ -555,8 +547,6 @@ Public Class EditScript
   End Sub
 
   Private Sub cmsEdit_Opening(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles cmsEdit.Opening
-
-    Dim cms As ContextMenuStrip = DirectCast(sender, ContextMenuStrip)
 
     ' The menu opens only for exactly one selected item that carries a command. This is why the
     ' click handlers can cast the Tag directly.

@@ -1048,11 +1048,9 @@ Module Gbl
 
         sqlc.Connection = _connSQL
         Dim sdrdr As SqlClient.SqlDataReader = sqlc.ExecuteReader()
-        Dim sDB As String
         While sdrdr.Read()
-            sDB = sdrdr("name").ToString
             ReDim Preserve sDBs(nIndex)
-            sDBs(nIndex) = sDB
+            sDBs(nIndex) = sdrdr("name").ToString
             nIndex += 1
         End While
 

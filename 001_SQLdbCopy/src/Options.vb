@@ -180,7 +180,7 @@ Public Class Options
         ' Set the folder to match the current folder in the text box.
         FolderBrowserDialog1.SelectedPath = txtOverrideFolder.Text
         ' Set the description.
-        FolderBrowserDialog1.Description = String.Format(My.Resources.Resources.MsgSelFolder, My.Resources.Resources.ConstOverride)
+        FolderBrowserDialog1.Description = String.Format(My.Resources.MsgSelFolder, My.Resources.ConstOverride)
         FolderBrowserDialog1.ShowNewFolderButton = True
 
         ' Cancelling the browser leaves the current folder unchanged.
@@ -203,7 +203,7 @@ Public Class Options
         ' Set the folder to match the current folder in the text box.
         FolderBrowserDialog1.SelectedPath = txtBackupFolder.Text
         ' Set the description.
-        FolderBrowserDialog1.Description = String.Format(My.Resources.Resources.MsgSelFolder, My.Resources.Resources.ConstBackups)
+        FolderBrowserDialog1.Description = String.Format(My.Resources.MsgSelFolder, My.Resources.ConstBackups)
         FolderBrowserDialog1.ShowNewFolderButton = True
 
         If FolderBrowserDialog1.ShowDialog(Me) = Windows.Forms.DialogResult.OK Then
@@ -221,7 +221,7 @@ Public Class Options
         ' Set the folder to match the current folder in the text box.
         FolderBrowserDialog1.SelectedPath = txtScriptFolder.Text
         ' Set the description.
-        FolderBrowserDialog1.Description = String.Format(My.Resources.Resources.MsgSelFolder, My.Resources.Resources.ConstScripts)
+        FolderBrowserDialog1.Description = String.Format(My.Resources.MsgSelFolder, My.Resources.ConstScripts)
         FolderBrowserDialog1.ShowNewFolderButton = True
 
         If FolderBrowserDialog1.ShowDialog(Me) = Windows.Forms.DialogResult.OK Then

@@ -190,7 +190,7 @@ Public Class General
         ' The column count comes from _ColumnNames, so the width and alignment arrays must be at
         ' least as long.
         For i As Integer = 0 To _ColumnNames.Length - 1
-            Dim col As ColumnHeader = _ListView.Columns.Add(_ColumnNames(i), _ColumnWidth(i), _ColumnAlign(i))
+            _ListView.Columns.Add(_ColumnNames(i), _ColumnWidth(i), _ColumnAlign(i))
         Next
         _ListView.ListViewItemSorter = New ListViewItemComparer(_SortColumn, _ColumnTypes, _SortOrder)
     End Sub

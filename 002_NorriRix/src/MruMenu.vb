@@ -543,7 +543,7 @@ Public Class MruMenu
                 items = {_Value}
             End If
         End If
-        menuItem = (New MruMenu.MruMenuItem(_Value, items, Me.m_ItemsToDisplay, Me.m_ClickedHandler))
+        menuItem = New MruMenu.MruMenuItem(_Value, items, Me.m_ItemsToDisplay, Me.m_ClickedHandler)
         ' Inserted at 0 so the newest entry is always first. The count is raised before
         ' resequencing because it bounds the loop there.
         Me.m_MRUMenuItem.DropDownItems.Insert(0, menuItem)
@@ -670,9 +670,7 @@ Public Class MruMenu
                 End If
                 _Path1 = _Path1 & items(i) & Path.DirectorySeparatorChar
             Next
-            Dim text As String = _Path1 & "..." & _Path2
-
-            Return text
+            Return _Path1 & "..." & _Path2
         Catch ex As Exception
             ' Any failure returns the input unchanged.
             Return _Value
@@ -707,12 +705,11 @@ Public Class MruMenu
                 ' A stored MruMax replaces the current maximum; if absent, the current maximum is
                 ' kept. The result bounds the loop below.
                 Me.m_MaxEntries = CType(regKey.GetValue(MruMenu.c_MruMax, Me.m_MaxEntries), Integer)
-                Dim maxnum As Integer = Me.m_MaxEntries
                 ' Slots are read from the highest down to Mru1 because AddMRU inserts at the top,
                 ' so Mru1 ends up first. Example: Mru1=A, Mru2=B adds B, then A, giving A above B.
-                For Index As Integer = maxnum To 1 Step -1
+                For Index As Integer = Me.m_MaxEntries To 1 Step -1
                     ' Missing slots come back as the empty default and are skipped below.
-                    Dim value As String = regKey.GetValue(MruMenu.c_Mru & Index.ToString, CType(String.Empty, String)).ToString
+                    Dim value As String = regKey.GetValue(MruMenu.c_Mru & Index.ToString, String.Empty).ToString
                     If ((Not value Is Nothing) AndAlso (value.Length > 0)) Then
                         Me.AddMRU(value)
                     End If
@@ -786,7 +783,7 @@ Public Class MruMenu
                 If index < 9 Then
                     newText = "&" & (index + 1).ToString()
                 ElseIf index = 9 Then
-                    newText = CType("1&0", String)
+                    newText = "1&0"
                 Else
                     newText = (index + 1).ToString()
                 End If

@@ -259,8 +259,7 @@ Public Class RegArray
       If TypeOf obj Is RegItem Then
         Dim RegItem As RegItem = CType(obj, RegItem)
         ' The ordering here is case-sensitive, unlike IndexOf.
-        Dim nCompare As Integer = Me.Text.CompareTo(RegItem.Text)
-        Return nCompare
+        Return Me.Text.CompareTo(RegItem.Text)
       Else
         Throw New Exception("Object is not RegItem")
       End If
