@@ -74,7 +74,7 @@ Public Class Main
         LoggingClose()
     End Sub
 
-    Private Sub frmMain_Load(ByVal sender As Object, ByVal e As EventArgs) Handles Me.Load
+    Private Sub Main_Load(ByVal sender As Object, ByVal e As EventArgs) Handles Me.Load
         Dim CmdLineValue As String
         Dim sName As String
         Dim sParts As String()
