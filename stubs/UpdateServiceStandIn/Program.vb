@@ -43,6 +43,8 @@ Public Module Program
             context.Response.StatusCode = status
             context.Response.ContentType = "text/xml; charset=utf-8"
             context.Response.ContentLength64 = data.Length
+            ' Each reply closes its connection, so no client keeps one to a stand-in that has since stopped.
+            context.Response.KeepAlive = False
             context.Response.OutputStream.Write(data, 0, data.Length)
             context.Response.Close()
         Loop
